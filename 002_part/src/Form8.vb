@@ -477,6 +477,31 @@ Public Class Form8
                         Form79.TextBox1.Text = RichTextBox1.Text
                         RichTextBox1.Text = ""
                         Me.BringToFront()
+                    Case 72
+                        Form80.Show()
+                        Form80.TextBox1.Text = RichTextBox1.Text
+                        RichTextBox1.Text = ""
+                        Me.BringToFront()
+                    Case 73
+                        Form81.Show()
+                        Form81.TextBox1.Text = RichTextBox1.Text
+                        RichTextBox1.Text = ""
+                        Me.BringToFront()
+                    Case 74
+                        Form82.Show()
+                        Form82.TextBox1.Text = RichTextBox1.Text
+                        RichTextBox1.Text = ""
+                        Me.BringToFront()
+                    Case 75
+                        Form83.Show()
+                        Form83.TextBox1.Text = RichTextBox1.Text
+                        RichTextBox1.Text = ""
+                        Me.BringToFront()
+                    Case 76
+                        Form84.Show()
+                        Form84.TextBox1.Text = RichTextBox1.Text
+                        RichTextBox1.Text = ""
+                        Me.BringToFront()
                     Case 77
                         Form85.Show()
                         Form85.TextBox1.Text = RichTextBox1.Text
