@@ -1,9 +1,9 @@
 Public Class Form18
 
     ''' <summary>
-    ''' Runs whenever this form's ForeColor changes, so setting ForeColor is what raises the prompt.
+    ''' Runs when Form11 shows this form, so showing it is what raises the prompt.
     ''' </summary>
-    Private Sub Form18_ForeColorChanged(sender As Object, e As EventArgs) Handles Me.ForeColorChanged
+    Private Sub Form18_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         Dim result As DialogResult = MessageBox.Show("・続ける時は，「はい」を" & vbLf & "　ただし，記録は消去されます。" & vbLf & vbLf &
                "・終了するときは「いいえ」を" & vbLf & "　ただし，関係のフォームは全てクローズされます。", "",
                MessageBoxButtons.YesNo, MessageBoxIcon.Asterisk)

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports ラベル配列.My
 
 Public Class SieveTests
@@ -45,10 +44,9 @@ Public Class SieveTests
                    Assert.Equal({"値を入力して下さい。", "1050000以下にして下さい"}, texts)
                    Assert.Equal("", f.Label1.Text)
 
-                   Dim keyPress = GetType(Control).GetMethod("OnKeyPress", BindingFlags.NonPublic Or BindingFlags.Instance)
                    For Each key In {"7"c, ControlChars.Back, "a"c, "-"c, "."c}
                        Dim e As New KeyPressEventArgs(key)
-                       keyPress.Invoke(f.TextBox1, {e})
+                       Ui.Raise(f.TextBox1, "OnKeyPress", e)
                        Assert.Equal(key <> "7"c AndAlso key <> ControlChars.Back, e.Handled)
                    Next
                End Sub)
