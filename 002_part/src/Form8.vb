@@ -23,10 +23,18 @@ Public Class Form8
             Exit Sub
         End If
 
+        ' There is no prime below 2.
+        If TextBox1.Text < 2 Then
+            Label1.Text = 0
+            RichTextBox1.Text = ""
+            Exit Sub
+        End If
+
         '配列の用意
-        Dim re(TextBox1.Text) As Long
-        ' Each array's upper bound is N, so it runs from 0 to N. re holds the candidates, a holds
-        ' the primes in order from a(1), and b collects the survivors of one pass from b(1).
+        Dim re(TextBox1.Text + 1) As Long
+        ' a and b run from 0 to N, re to N + 1 for the reset after the first pass when N is 3.
+        ' re holds the candidates, a holds the primes in order from a(1), and b collects the
+        ' survivors of one pass from b(1).
         Dim a(TextBox1.Text) As Long
         Dim b(TextBox1.Text) As Long
 
@@ -73,7 +81,7 @@ Public Class Form8
                     m = m + 1
                 End If
                 i = i + 1
-            Loop Until i = max + 2
+            Loop Until i >= max + 2
 
             ' m is one past the last survivor, so setting max = m makes the next scan cover re(3)
             ' to re(m + 1), exactly the m - 1 survivors. Example with N = 10: the pass for 2 keeps
@@ -94,11 +102,9 @@ Public Class Form8
             'おいてあったものを入れる
 
             'リセットすべき部分のreを０にして、メンバーのみをもう一度入れる。
-            If b(1) = j Then
-                ' b(1) can equal j only when this pass kept nothing. In that case b(1) still holds
-                ' the value from the previous pass, which is what j was set to, while any survivor
-                ' would be larger than j. On the first pass b(1) is 0, so this cannot trigger
-                ' early. Example with N = 10: after the pass for 7 nothing is left, and the count
+            If m = 1 Then
+                ' m is still 1 only when this pass kept nothing, as on the first pass when N is 2.
+                ' Example with N = 10: after the pass for 7 nothing is left, and the count
                 ' shown is 4 (2, 3, 5, 7).
                 Label1.Text = n
                 Exit While

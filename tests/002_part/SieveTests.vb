@@ -15,6 +15,13 @@ Public Class SieveTests
                    Assert.EndsWith(",/,9973", f.RichTextBox1.Text)
                    Assert.Equal(1229, (moved & f.RichTextBox1.Text).Split({",/,"}, StringSplitOptions.None).Length)
                    Assert.False(MyProject.Forms.Form10.Visible)
+
+                   For Each limit In {"0", "1", "2", "3"}
+                       f.TextBox1.Text = limit
+                       f.Button1.PerformClick()
+                       Assert.Equal({"0", "0", "1", "2"}(CInt(limit)), f.Label1.Text)
+                       Assert.Equal({"", "", "2", "2,/,3"}(CInt(limit)), f.RichTextBox1.Text)
+                   Next
                End Sub)
     End Sub
 
