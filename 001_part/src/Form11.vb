@@ -179,21 +179,20 @@ Public Class Form11
         Dim lft, minx, muki, t, neko, hyousuu As Integer  '算数算出用
 
 
+        ' A problem whose solution was shown without grading never ran reportmondai, so its record
+        ' cell is advanced here instead, before the limit below is checked.
+        If Not kaitohan And kaisetu Then
+            monsu += 1
+        End If
+        kaitohan = False
+        kaisetu = False
+
         ' The record grid holds 30 cells (3 columns of 10). Past that no new problem is made.
         If monsu > 30 Then
             Form18.Show()
             Form18.BringToFront()
             Exit Sub
         End If
-
-
-        ' A problem whose solution was shown without grading never ran reportmondai, so its record
-        ' cell is advanced here instead.
-        If Not kaitohan And kaisetu Then
-            monsu += 1
-        End If
-        kaitohan = False
-        kaisetu = False
         han = True
         Button2.Show()
 
@@ -381,7 +380,8 @@ Public Class Form11
                 monpattern = 7  '問題パターン
                 neko = sosuform(43)
                 muki = sosuform(43)
-                ' All three come from indices 2 to 6. The bumps below can push an index to 7 or 8.
+                ' All three come from indices 2 to 6. The bumps below can push an index to 7 or 8, or
+                ' muki down to 1, whose sosu is 0.
                 tori = sosuform(43)  '重複チェック
                 lft = 0
 
@@ -395,6 +395,9 @@ Public Class Form11
 
                 If tori = muki Then  '重複を防ぐ
                     muki -= 1
+                    If muki = neko Then
+                        muki -= 1
+                    End If
                 End If
 
                 fa1 = sosu(neko)
@@ -548,10 +551,13 @@ Public Class Form11
         If Not Form12.PictureBox1.Image Is Nothing Then
             Dim p1 As New Bitmap(Form12.PictureBox1.Image)
             g.DrawImage(p1, 0, 0, Form12.PictureBox1.Width, Form12.PictureBox1.Height)
+            p1.Dispose()
         End If
 
         ' Cells are 200×50 on a 250 by 50 pitch.
         g.DrawImage(p, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.Dispose()
+        p.Dispose()
         Form12.PictureBox1.Image = canvasall
     End Sub
 
@@ -573,9 +579,12 @@ Public Class Form11
         If Not Form12.PictureBox1.Image Is Nothing Then
             Dim p1 As New Bitmap(Form12.PictureBox1.Image)
             g.DrawImage(p1, 0, 0, Form12.PictureBox1.Width, Form12.PictureBox1.Height)
+            p1.Dispose()
         End If
 
         g.DrawImage(p, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.Dispose()
+        p.Dispose()
         Form12.PictureBox1.Image = canvasall
         ' Only grading moves to the next cell. Button1_Click covers the shown-solution case.
         monsu += 1
@@ -601,6 +610,10 @@ Public Class Form11
     End Sub
 
     Sub kurikaito()
+        ' Grades once per problem: han is set by Button1_Click and cleared below.
+        If Not han Then
+            Exit Sub
+        End If
         Button2.Hide()
         Button1.Show()
         Dim p As New Bitmap(PictureBox1.Image)
@@ -613,8 +626,12 @@ Public Class Form11
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                g.Dispose()
+                p.Dispose()
+                pj5.Dispose()
                 Exit Sub
             End If
+            han = False
 
 
             ' Plain string compare: "√15" matches, while "015" or "1√15" do not.
@@ -664,6 +681,8 @@ Public Class Form11
 
         End If
 
+        g.Dispose()
+        pj5.Dispose()
         PictureBox1.Image = p
         PictureBox1.BringToFront()
         kaitohan = True
@@ -673,13 +692,12 @@ Public Class Form11
 
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' han is set per problem in Button1_Click. A second Enter after grading moves focus to
-            ' Button1 instead of grading again.
+            ' han is set per problem in Button1_Click and cleared by grading. An Enter after grading
+            ' moves focus to Button1 instead of grading again.
             If Not han Then
                 Button1.Focus()
                 Exit Sub
             End If
-            han = False
             kurikaito()
         End If
 
@@ -881,8 +899,8 @@ Public Class Form11
 
         Dim sisuup As Integer
         If sisu > 1 Then
-            sisuup = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + sisuup, 6)
+            sisuup = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             sisuup = 0
         End If

@@ -39,6 +39,7 @@ Public Class Form13
         Dim mgumon11 As Bitmap = New Bitmap(Form11.PictureBox1.Image)
         g13.InterpolationMode = InterpolationMode.HighQualityBicubic
         g13.DrawImage(mgumon11, 0, 0, 300, 60)
+        mgumon11.Dispose()
         PictureBox2.Image = img13
         ' The designer placeholder texts are cleared so that only the labels a case sets later
         ' become visible.
@@ -208,6 +209,8 @@ Public Class Form13
         gb3.DrawImage(rutovas, 5, 5, 150, 220)
         gb3.FillRectangle(Brushes.Blue, 0, 40, PictureBox3.Width, 50)
         gb3.FillRectangle(Brushes.Blue, 135, 0, 140, 60)
+        gb3.Dispose()
+        If PictureBox3.Image IsNot Nothing Then PictureBox3.Image.Dispose()
         PictureBox3.Image = mgb3
         ggb.FillRectangle(Brushes.White, 0, 0, 450, 100)
     End Sub
@@ -321,11 +324,11 @@ Public Class Form13
         Dim ss As String
         Dim itix2 As Integer
         Dim itixw As Integer
-        ' With sisu above 1, a small "2" is placed after ssn, and the "×nsn" part moves 7 px
-        ' right.
+        ' With sisu above 1, a small "2" is placed after ssn, and the "×nsn" part moves 22 px
+        ' right, past it.
         If sisu > 1 Then
-            itix2 = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + itix2, 6)
+            itix2 = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             itix2 = 0
         End If

@@ -105,6 +105,8 @@ Public Class Form14
         itb = rutosoto(ita + itb + 150, 0, "b", "a", 0)
 
         dg.DrawImage(rutovas, 0, 440, 350, 200)
+        dg.Dispose()
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = b
     End Sub
     ''' <summary>
@@ -146,8 +148,8 @@ Public Class Form14
 
             '描画用のペンやブラシを作成
             gb.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            ' The 1000x80 strip is stretched into 350x160, which is 0.35 across and 2 down.
-            gb.DrawImage(mgaa, 0, 0, 350, 160)
+            ' The 1000x80 strip is stretched into 1000x160, which doubles it down only.
+            gb.DrawImage(mgaa, 0, 0, 1000, 160)
             If fugoa = -1 Then
                 gb.DrawString("-", fnbig, Brushes.Black, 20, 25)
             End If
@@ -321,14 +323,14 @@ Public Class Form14
             g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
 
             If sisu > 1 Then
-                itc = 7
-                g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + itc, 6)
+                itc = 22
+                g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
 
             Else
                 itc = 0
             End If
 
-            ' When nsn is empty, itc becomes -10 whatever sisu was, replacing the 7 set for the
+            ' When nsn is empty, itc becomes -10 whatever sisu was, replacing the 22 set for the
             ' exponent.
             If nsn = "" Then
                 ss = ""

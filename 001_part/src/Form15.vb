@@ -73,7 +73,8 @@ Public Class Form15
         ggb.DrawString("a", fnbig, Brushes.Black, p + 60, 0)
         ruto(p + 60 + 30, 0, "b")
         gmi2.DrawImage(rutovas, 50, 200, 350, 200)
-
+        gmi2.Dispose()
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = mik2
     End Sub
     Public Function rutosoto2(itix As Integer, itiy As Integer, nsn As String, ssn As String, sisu As Integer) As Integer
@@ -184,8 +185,8 @@ Public Class Form15
         Dim sn As String
         Dim sisusa As Integer
         If sisu > 1 Then
-            sisusa = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + sisusa, 6)
+            sisusa = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             sisusa = 0
         End If
@@ -271,5 +272,11 @@ Public Class Form15
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
         Form16.Show()
+    End Sub
+
+    Private Sub Form15_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        For Each d As IDisposable In New IDisposable() {ggb, rutovas, g, mgaa, gb, mgbb, fnbig, fnsisu, fnt3, rutopen}
+            d.Dispose()
+        Next
     End Sub
 End Class

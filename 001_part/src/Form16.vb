@@ -78,13 +78,15 @@ Public Class Form16
         i = nijyou(0, 0, "17", "=")
         nijyou(i, 0, "16", "+17+16=256+33=289  である")
         gb.DrawImage(rutovas, 10, 440, 350, 200)
+        gb.Dispose()
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = mgbb
     End Sub
 
     Function nijyou(itix As Integer, itiy As Integer, sn As String, sn2 As String) As Integer
         ' An empty base draws nothing and adds no width.
         If sn = "" Then Return 0
-        g.FillRectangle(Brushes.White, 0, 0, 350, 80)
+        g.FillRectangle(Brushes.White, 0, 0, 1000, 80)
         g.DrawString(sn, fnbig, Brushes.Black, 0, 0)
         ' Assumes a fixed 27 px per character. The exponent goes just right of the base and the
         ' rest of the text after it.
@@ -117,4 +119,10 @@ Public Class Form16
         ' the following text starts.
         Return 38 + 27 * sn.Length + 10
     End Function
+
+    Private Sub Form16_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        For Each d As IDisposable In New IDisposable() {ggb, rutovas, g, mgaa, gb, mgbb, fnbig, fnsisu, fnt3, rutopen}
+            d.Dispose()
+        Next
+    End Sub
 End Class

@@ -106,7 +106,8 @@ Public Class Form17
         ggb.DrawString("=", fnbig, Brushes.Black, shita1 + shita2 + 60, 25)
         tobun = rutobun(shita1 + shita2 + 120, 0, "a", "b")
         gaaoo.DrawImage(rutovas, 0, 440, 350, 200)
-
+        gaaoo.Dispose()
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = btmp
 
     End Sub
@@ -240,7 +241,7 @@ Public Class Form17
             gb.DrawString("(√", fnbig, Brushes.Black, kokousa, 55)
             gb.DrawString(ssn + " )", fnbig, Brushes.Black, 38 + kokousa + 20, 56)
             gb.DrawLine(rutopen, 38 + kokousa, 60, 27 * ssn.Length + 20 + 38 + kokousa, 60)
-            gb.DrawString("2", fnsisu, Brushes.Black, 27 * usn.Length + 60 + 38 + kokousa, 56)
+            gb.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 60 + 38 + kokousa, 56)
         Else
             gb.DrawString("(√", fnbig, Brushes.Black, kokousa, 0)
             gb.DrawString(usn + " )", fnbig, Brushes.Black, 38 + kokousa + 20, 1)
@@ -251,7 +252,7 @@ Public Class Form17
             gb.DrawString("(√", fnbig, Brushes.Black, 0, 55)
             gb.DrawString(ssn + " )", fnbig, Brushes.Black, 58, 56)
             gb.DrawLine(rutopen, 58, 60, 27 * ssn.Length + 40 + 38, 60)
-            gb.DrawString("2", fnsisu, Brushes.Black, 27 * usn.Length + 60 + 38, 56)
+            gb.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 60 + 38, 56)
 
         End If
         gb.DrawLine(rutopen, 5, 53, 27 * zenbulongesd.Length + 20 + 38 + 10 + 40, 53)
@@ -281,7 +282,7 @@ Public Class Form17
             Return 0
         End If
 
-        If usn.Length + usn.Length > ssn.Length + ssn.Length Then
+        If usn.Length + usn2.Length > ssn.Length + ssn2.Length Then
             zenbulongesd = usn + usn2
         Else
             zenbulongesd = ssn + ssn2
@@ -684,8 +685,8 @@ Public Class Form17
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            zusane = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + zusane, 6)
+            zusane = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             zusane = 0
         End If
@@ -703,7 +704,7 @@ Public Class Form17
         g.DrawLine(rutopen, 38, 5, 27 * nson.Length + 82 + zusane + 27 * ssn.Length, 5)
         ggb.DrawImage(mgaa, itix, itiy)
 
-        ' Example: ssn "a", nsn "b", sisu 2 give 38 + 54 + 34 + 7 + 27 = 160.
+        ' Example: ssn "a", nsn "b", sisu 2 give 38 + 54 + 34 + 22 + 27 = 175.
         okurau = 38 + 27 * nson.Length + 34 + zusane + 27 * ssn.Length
 
         Return okurau

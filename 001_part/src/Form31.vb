@@ -68,21 +68,20 @@ Public Class Form31
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        ' Button1 stays hidden until the answer is checked or the solution is shown. A question
+        ' whose solution was opened but never checked gets its log slot advanced here, before the
+        ' limit below. A checked question is advanced in reportmondai instead.
+        If kaitohan = False And kaisetu = True Then
+            monsu = monsu + 1
+        End If
+        kaitohan = False
+        kaisetu = False
         ' At most 30 questions fit the log grid of 3 columns × 10 rows, so after that only Form34
         ' is shown.
         If monsu > 30 Then
             Form34.Show()
             Form34.BringToFront()
         Else
-            ' Button1 stays hidden until the answer is checked or the solution is shown. A
-            ' question whose solution was opened but never checked gets its log slot advanced
-            ' here. A checked question is advanced in reportmondai instead.
-            If kaitohan = False And kaisetu = True Then
-                monsu = monsu + 1
-            End If
-            kaitohan = False
-            kaisetu = False
-
             han = True
             Button2.Show()
             Label6.Text = (Integer.Parse(Label6.Text) + 1).ToString
@@ -300,8 +299,11 @@ Public Class Form31
         If Form32.PictureBox1.Image IsNot Nothing Then
             Dim canvas00 As New Bitmap(Form32.PictureBox1.Image)
             ggaa.DrawImage(canvas00, 0, 0, Form32.PictureBox1.Width, Form32.PictureBox1.Height)
+            canvas00.Dispose()
         End If
         ggaa.DrawImage(mgaa, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        ggaa.Dispose()
+        mgaa.Dispose()
 
         Form32.PictureBox1.Image = canvasall
 
@@ -327,8 +329,11 @@ Public Class Form31
         If Form32.PictureBox1.Image IsNot Nothing Then
             Dim canvas00 As New Bitmap(Form32.PictureBox1.Image)
             ggaa.DrawImage(canvas00, 0, 0, Form32.PictureBox1.Width, Form32.PictureBox1.Height)
+            canvas00.Dispose()
         End If
         ggaa.DrawImage(mgaa, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        ggaa.Dispose()
+        mgaa.Dispose()
 
         Form32.PictureBox1.Image = canvasall
 
@@ -357,6 +362,10 @@ Public Class Form31
         Dim i, sita As Integer
         Dim a1, a2, ans1, ansx, ansxx As String
 
+        ' A question is checked once: han is set by Button1_Click and cleared below.
+        If han = False Then
+            Exit Sub
+        End If
         Button2.Hide()
         Button1.Show()
 
@@ -373,8 +382,12 @@ Public Class Form31
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                g.Dispose()
+                mg.Dispose()
+                guopen.Dispose()
                 Exit Sub
             End If
+            han = False
             ' The check is an exact string match. "√240" or "12 √15" for 12√15 counts as wrong,
             ' and the √ must be the same character the R key and Button7 insert.
             If kota1st = TextBox5.Text Then
@@ -417,6 +430,8 @@ Public Class Form31
             End If
         End If
 
+        g.Dispose()
+        guopen.Dispose()
         PictureBox1.Image = mg
         PictureBox1.BringToFront()
 
@@ -427,13 +442,12 @@ Public Class Form31
 
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = Keys.Enter Then
-            ' han is cleared after the first Enter, so a second Enter only moves focus to Button1
-            ' instead of checking again.
+            ' han is cleared once the answer is checked, so a later Enter only moves focus to
+            ' Button1 instead of checking again.
             If han = False Then
                 Button1.Focus()
                 Exit Sub
             End If
-            han = False
             kurikaito()
         End If
 
@@ -553,8 +567,8 @@ Public Class Form31
             g.DrawString("√", fnbig, Brushes.Black, 0, 0)
             g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
             If sisu > 1 Then
-                mutukako = 7
-                g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + mutukako, 6)
+                mutukako = 22
+                g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
             Else
                 mutukako = 0
             End If

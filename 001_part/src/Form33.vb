@@ -44,6 +44,7 @@ Public Class Form33
         Dim bmp1 As New Bitmap(Form31.PictureBox1.Image)
         g13.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         g13.DrawImage(bmp1, 0, 0, 300, 60)
+        bmp1.Dispose()
 
         PictureBox2.Image = img13
 
@@ -348,6 +349,7 @@ matitudaga:
         gp3.FillRectangle(Brushes.Blue, 0, 40, PictureBox3.Width, 50)
 
         gp3.FillRectangle(Brushes.Blue, 135, 0, 140, 60)
+        gp3.Dispose()
         PictureBox3.Image = cvsp3
         ggb.FillRectangle(Brushes.White, 0, 0, 450, 100)
 
@@ -473,8 +475,8 @@ matitudaga:
 
         Dim ss As String, pst As Integer
         If sisu > 1 Then
-            pst = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + pst, 6)
+            pst = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             pst = 0
         End If

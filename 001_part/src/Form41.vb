@@ -81,20 +81,20 @@ Public Class Form41
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        If monsu > 30 Then
-            Form44.Show()
-            Form44.BringToFront()
-            Exit Sub
-        End If
-
         ' A solution viewed without answering never reaches reportmondai, so monsu is advanced
-        ' here to move the record to a new slot. kaitohan prevents a second advance after an
-        ' answered problem.
+        ' here to move the record to a new slot, before the limit below. kaitohan prevents a
+        ' second advance after an answered problem.
         If kaitohan = False And kaisetu = True Then
             monsu = monsu + 1
         End If
         kaitohan = False
         kaisetu = False
+
+        If monsu > 30 Then
+            Form44.Show()
+            Form44.BringToFront()
+            Exit Sub
+        End If
 
         han = True
 
@@ -149,8 +149,6 @@ Public Class Form41
             Else
                 fa1 = rr.Next(1, 3)
             End If
-
-            fa1 = rr.Next(1, 10)
 
             If fa1 = 1 Then
                 f1 = ""
@@ -234,13 +232,13 @@ Public Class Form41
         l4 = isx + lsx + 80
         ggb.DrawString("=", fnbig, Brushes.Black, l4, 40)
 
-        ' Takes the last table entry that divides both radicands. Later entries are products of
-        ' earlier ones, so this is the largest listed one. √12×√18 is 2√3×3√2, which share no
-        ' entry, giving kota1 6, kota2 6 and "6√6". √8×√18 gives yaku 2, kota2 1 and "12".
+        ' Takes the largest number that divides both square-free radicands, so what is left
+        ' under the root is square-free too. √12×√18 is 2√3×3√2, which share none, giving kota1
+        ' 6, kota2 6 and "6√6". √8×√18 gives yaku 2, kota2 1 and "12".
         yaku = 1
-        For i = 1 To 10
-            If ba1 Mod f(i) = 0 And ba2 Mod f(i) = 0 Then
-                yaku = f(i)
+        For i = 1 To ba1
+            If ba1 Mod i = 0 And ba2 Mod i = 0 Then
+                yaku = i
             End If
         Next
 
@@ -380,9 +378,12 @@ Public Class Form41
         If Form42.PictureBox1.Image IsNot Nothing Then
             Dim kirokuuu As New Bitmap(Form42.PictureBox1.Image)
             g.DrawImage(kirokuuu, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
+            kirokuuu.Dispose()
         End If
 
         g.DrawImage(tango1, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.Dispose()
+        tango1.Dispose()
 
         Form42.PictureBox1.Image = canvasall
 
@@ -405,11 +406,14 @@ Public Class Form41
         If Form42.PictureBox1.Image IsNot Nothing Then
             Dim kirokuuu As New Bitmap(Form42.PictureBox1.Image)
             g.DrawImage(kirokuuu, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
+            kirokuuu.Dispose()
         End If
 
         ' monde drew the unanswered problem into this same slot. Redrawing it with the marked
         ' answer and only then advancing monsu keeps one slot per problem.
         g.DrawImage(tango1, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.Dispose()
+        tango1.Dispose()
 
         Form42.PictureBox1.Image = canvasall
 
@@ -440,6 +444,10 @@ Public Class Form41
     End Sub
 
     Public Sub kurikaito()
+        ' A problem is checked once: han is set by Button1_Click and cleared below.
+        If han = False Then
+            Exit Sub
+        End If
 
         Button2.Hide()
         Button1.Show()
@@ -454,8 +462,12 @@ Public Class Form41
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                g.Dispose()
+                tango1.Dispose()
+                kpen.Dispose()
                 Exit Sub
             End If
+            han = False
 
             If kota1st = TextBox5.Text Then
                 ' The fill behind the answer area marks the result in the record: light cyan for
@@ -504,6 +516,8 @@ Public Class Form41
             End If
         End If
 
+        g.Dispose()
+        kpen.Dispose()
         PictureBox1.Image = (tango1)
         PictureBox1.BringToFront()
 
@@ -516,13 +530,12 @@ Public Class Form41
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown
 
         If e.KeyCode = Keys.Enter Then
-            ' han is true only between showing a problem and the first Enter, so a second Enter
-            ' moves focus to Button1 instead of checking again.
+            ' han is true only between showing a problem and its check, so a later Enter moves
+            ' focus to Button1 instead of checking again.
             If han = False Then
                 Button1.Focus()
                 Exit Sub
             End If
-            han = False
             kurikaito()
         End If
 
@@ -701,8 +714,8 @@ Public Class Form41
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         Dim kuku1 As Integer
         If sisu > 1 Then
-            kuku1 = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + kuku1, 6)
+            kuku1 = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             kuku1 = 0
 

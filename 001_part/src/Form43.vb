@@ -33,6 +33,7 @@ Public Class Form43
 
         g13.InterpolationMode = InterpolationMode.HighQualityBicubic
         g13.DrawImage(bps, 0, 0, 300, 60)
+        bps.Dispose()
         PictureBox2.Image = img13
         Label1.Text = ""
         Label2.Text = ""
@@ -62,6 +63,7 @@ Public Class Form43
 
         Dim kakusu, i2, kata As Integer
         kakusu = Form41.yaku
+        ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
         ggb.DrawString(f1, fnbig, Brushes.Black, 0, 0)
         bun1 = ruto((f1.Length * 27) + 6, 0, b1) + f1.Length * 27
         ggb.DrawString("×", fnbig, Brushes.Black, bun1, 0)
@@ -369,6 +371,7 @@ Public Class Form43
         ' strip around the formula.
         g1.FillRectangle(Brushes.Blue, 0, 40, PictureBox3.Width, 50)
         g1.FillRectangle(Brushes.Blue, 135, 0, 140, 60)
+        g1.Dispose()
         PictureBox3.Image = mt
         ' Leaves the rutovas strip white, so the first step drawn by Button1 starts on a blank
         ' strip.
@@ -488,8 +491,8 @@ Public Class Form43
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            k31 = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + k31, 6)
+            k31 = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             k31 = 0
         End If

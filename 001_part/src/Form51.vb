@@ -70,12 +70,6 @@ Public Class Form51
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        ' Thirty problems fill the 3×10 record sheet. After that, no new problem is made.
-        If monsu > 30 Then
-            Form54.Show()
-            Form54.BringToFront()
-            Exit Sub
-        End If
         ' A problem whose explanation was opened without grading still uses up its record slot,
         ' because reportmondai never ran to advance monsu.
         If (kaitohan = False) And kaisetu Then
@@ -83,6 +77,12 @@ Public Class Form51
         End If
         kaitohan = False
         kaisetu = False
+        ' Thirty problems fill the 3×10 record sheet. After that, no new problem is made.
+        If monsu > 30 Then
+            Form54.Show()
+            Form54.BringToFront()
+            Exit Sub
+        End If
 
         han = True
 
@@ -303,10 +303,13 @@ Public Class Form51
             ' bitmap gc draws on.
             Dim bmp As Bitmap = New Bitmap(Form52.PictureBox1.Image)
             gc.DrawImage(bmp, 0, 0, Form52.PictureBox1.Width, Form52.PictureBox1.Height)
+            bmp.Dispose()
         End If
 
         ' Each problem is scaled into a 200×50 cell. Columns are 250 apart and rows 50 apart.
         gc.DrawImage(bitmap, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        gc.Dispose()
+        bitmap.Dispose()
 
         Form52.PictureBox1.Image = canvasall
     End Sub
@@ -326,9 +329,12 @@ Public Class Form51
         If Form52.PictureBox1.Image IsNot Nothing Then
             Dim bmp As Bitmap = New Bitmap(Form52.PictureBox1.Image)
             gc.DrawImage(bmp, 0, 0, Form52.PictureBox1.Width, Form52.PictureBox1.Height)
+            bmp.Dispose()
         End If
 
         gc.DrawImage(bitmap, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        gc.Dispose()
+        bitmap.Dispose()
 
         Form52.PictureBox1.Image = canvasall
         ' monsu advances only after the answered image overwrites its slot, so the next monde
@@ -356,6 +362,8 @@ Public Class Form51
     End Sub
 
     Sub kurikaito()
+        ' A problem is graded once: han is set by Button1_Click and cleared below.
+        If Not han Then Exit Sub
 
         Button2.Hide()
         Button1.Show()
@@ -370,8 +378,12 @@ Public Class Form51
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                gpic.Dispose()
+                picbmp.Dispose()
+                rutowen.Dispose()
                 Exit Sub
             End If
+            han = False
             If kota1st = TextBox5.Text Then
                 gpic.FillRectangle(Brushes.LightCyan, 450, 0, 365, 130)
                 kaitogosei()
@@ -413,6 +425,8 @@ Public Class Form51
             End If
 
         End If
+        gpic.Dispose()
+        rutowen.Dispose()
         ' This must be assigned before reportmondai, which records whatever PictureBox1 shows.
         PictureBox1.Image = picbmp
         PictureBox1.BringToFront()
@@ -428,9 +442,8 @@ Public Class Form51
                 Button1.Focus()
                 Exit Sub
             End If
-            ' han is cleared before grading, so a second Enter in the box only moves focus instead
-            ' of grading again. Only a new problem sets it True.
-            han = False
+            ' Grading clears han, so a later Enter in the box only moves focus instead of grading
+            ' again. Only a new problem sets it True.
             kurikaito()
         End If
         ' The letter r itself is blocked in TextBox5_KeyPress, so only the √ is added.
@@ -576,8 +589,8 @@ Public Class Form51
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            sisux = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + sisux, 6)
+            sisux = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             sisux = 0
         End If

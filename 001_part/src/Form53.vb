@@ -37,6 +37,7 @@ Public Class Form53
         ' The copy is scaled to 300×60 on a 214×57 bitmap, so anything beyond that size is
         ' clipped.
         g13.DrawImage(a, 0, 0, 300, 60)
+        a.Dispose()
         PictureBox2.Image = img13
         Label1.Text = ""
         Label2.Text = ""
@@ -185,6 +186,7 @@ Public Class Form53
         gg2.FillRectangle(Brushes.Blue, 0, 40, PictureBox3.Width, 50)
         gg2.FillRectangle(Brushes.Blue, 135, 0, 140, 60)                 'パターン4
 
+        gg2.Dispose()
         PictureBox3.Image = canvas2
         ' Blanks the rule out of rutovas so it does not show under the first step drawn by
         ' Button1.
@@ -306,8 +308,8 @@ Public Class Form53
         Dim sn1 As String
         Dim sisusize As Integer
         If sisu > 1 Then
-            sisusize = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + sisusize, 6) '7は番号の関係
+            sisusize = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6) '7は番号の関係
         Else
             sisusize = 0
         End If
@@ -455,10 +457,10 @@ Public Class Form53
         g.FillRectangle(Brushes.White, 0, 0, 550, 80)
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         Me.gb.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic 'mgaaを広げて書き込み短くしたmgabは1.2倍し文字は1.2倍
-        ' Stretching the 550×80 scratch into 350×160 doubles its height, so one √ sign grows to
+        ' Stretching the 550×80 scratch into 550×160 doubles its height, so one √ sign grows to
         ' span numerator and denominator. A strip at its top is then blanked before the two bars
         ' are drawn.
-        gb.DrawImage(mgaa, 0, 0, 350, 160)
+        gb.DrawImage(mgaa, 0, 0, 550, 160)
         gb.FillRectangle(Brushes.White, 38, 0, 45, 20)
         gb.DrawLine(rutopen, 35, 5, 27 * fnbu.Length + 20 + 38, 5)
         gb.DrawLine(rutopen, 40, 54, 27 * fnbu.Length + 20 + 35, 54)
@@ -499,7 +501,7 @@ Public Class Form53
         End If
         g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * fnbu.Length + 17 + 20 + kakko2, 0)
         Me.gb.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic 'mgaaを広げて書き込み短くしたmgabは1.2倍し文字は1.2倍
-        gb.DrawImage(mgaa, 0, 0, 350, 160)
+        gb.DrawImage(mgaa, 0, 0, 550, 160)
         If fugoa = -1 Then
             gb.DrawString("-", fnbig, Brushes.Black, 20, 25)
         End If

@@ -206,23 +206,22 @@ Public Class Form61
     End Function
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        ' A problem whose solution window was opened without checking an answer never reached
+        ' reportmondai, so it is advanced here, before the limit below, to keep its log entry. If
+        ' neither happened, the next problem overwrites the same cell.
+        If kaitohan = False And kaisetu = True Then
+            monsu += 1
+        End If
+
+        kaitohan = False
+        kaisetu = False
         ' The log holds 30 cells, three columns of ten. Past that, Form65 is shown instead of a
         ' new problem.
         If monsu > 30 Then
             Form65.Show()
             Form65.BringToFront()
         Else
-            ' A problem whose solution window was opened without checking an answer never reached
-            ' reportmondai, so it is advanced here to keep its log entry. If neither happened, the
-            ' next problem overwrites the same cell.
-            If kaitohan = False And kaisetu = True Then
-                monsu += 1
-            End If
-
-            kaitohan = False
-            kaisetu = False
-
-            ' Allows one check by Enter in TextBox5; a check through Enter clears it again.
+            ' Allows one check, by Enter in TextBox5 or by Button2; the check clears it again.
             han = True
 
             Button2.Show()
@@ -500,10 +499,13 @@ Public Class Form61
         If Not Form62.PictureBox1.Image Is Nothing Then
             Dim mox As New Bitmap(Form62.PictureBox1.Image)
             mong.DrawImage(mox, 0, 0, Form62.PictureBox1.Width, Form62.PictureBox1.Height)
+            mox.Dispose()
         End If
 
         ' Each entry is the whole 631 × 130 problem image squeezed into a 200 × 50 cell.
         mong.DrawImage(mon, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        mong.Dispose()
+        mon.Dispose()
 
         Form62.PictureBox1.Image = canvasall
     End Sub
@@ -533,9 +535,12 @@ Public Class Form61
         If Not Form62.PictureBox1.Image Is Nothing Then
             Dim mox As New Bitmap(Form62.PictureBox1.Image)
             mong.DrawImage(mox, 0, 0, Form62.PictureBox1.Width, Form62.PictureBox1.Height)
+            mox.Dispose()
         End If
 
         mong.DrawImage(mon, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        mong.Dispose()
+        mon.Dispose()
 
         Form62.PictureBox1.Image = canvasall
 
@@ -568,8 +573,8 @@ Public Class Form61
     End Sub
 
     Sub kurikaito()
-        '問題がまだ無いときは何もしない
-        If PictureBox1.Image Is Nothing Then
+        '問題がまだ無いとき、答え合わせ済みのときは何もしない
+        If PictureBox1.Image Is Nothing Or Not han Then
             Exit Sub
         End If
         Button2.Hide()
@@ -586,6 +591,9 @@ Public Class Form61
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                mong4.Dispose()
+                mon4.Dispose()
+                pen6.Dispose()
                 Exit Sub
 
             ElseIf kota1st = TextBox5.Text Then
@@ -608,6 +616,7 @@ Public Class Form61
 
         ' VB "/" divides as Double, so the rate is not rounded: 2 correct of 3 shows
         ' 66.6666666666667. Label6 is raised when a problem is shown, so it is at least 1 here.
+        han = False
         Label10.Text = (Integer.Parse(Label8.Text) * 100 / Integer.Parse(Label6.Text)).ToString()
 
 
@@ -638,6 +647,8 @@ Public Class Form61
 
             End If
         End If
+        mong4.Dispose()
+        pen6.Dispose()
         PictureBox1.Image = mon4
         PictureBox1.BringToFront()
 
@@ -655,7 +666,6 @@ Public Class Form61
                 Button1.Focus()
                 Exit Sub
             Else
-                han = False
                 kurikaito()
             End If
         End If
@@ -869,8 +879,8 @@ Public Class Form61
             Dim ss As String '×を入れるかどうか
             Dim kukan As Integer '指数が存在するときの指数分の空きスペース
             If sisu > 1 Then
-                kukan = 7
-                g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + kukan, 6) '指数
+                kukan = 22
+                g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6) '指数
             Else
                 kukan = 0
             End If

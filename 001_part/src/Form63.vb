@@ -31,6 +31,7 @@ Public Class Form63
         Dim monban1 As New Bitmap(Form61.PictureBox1.Image)
         g13.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
         g13.DrawImage(monban1, 0, 0, 300, 60)
+        monban1.Dispose()
         PictureBox2.Image = img13
         Label1.Text = ""
         Label2.Text = ""
@@ -67,7 +68,7 @@ Public Class Form63
         Dim canvas As New Bitmap(200, 100)
         Dim g As Graphics = Graphics.FromImage(canvas)
         Dim x0 As Integer
-        Label6.Text = "平方根の乗法"
+        Label6.Text = "平方根の除法"
         Label7.Text = "a>0,b>0のとき"
         ggb.FillRectangle(Brushes.White, 0, 0, 100, 100)
         ' For "a" and "b" the stacked roots are 38+27+20 = 85 px wide, so "=" goes at x=155 and
@@ -81,6 +82,7 @@ Public Class Form63
         g.FillRectangle(Brushes.Blue, 0, 0, 5, PictureBox3.Height)
         g.FillRectangle(Brushes.Blue, PictureBox3.Width - 5, 5, PictureBox3.Width, 160)
         g.FillRectangle(Brushes.Blue, 0, PictureBox3.Height - 5, PictureBox3.Width - 5, PictureBox3.Height)
+        g.Dispose()
         PictureBox3.Image = canvas
         ' Leaves rutovas white so the next Button1 drawing starts on a clean buffer.
         ggb.FillRectangle(Brushes.White, 0, 0, 450, 100)
@@ -191,8 +193,8 @@ Public Class Form63
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            itigo = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + itigo, 6)
+            itigo = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             itigo = 0
         End If
@@ -374,7 +376,7 @@ Public Class Form63
         g.DrawString(")", fnbig, Brushes.Black, tnn2, 0)
 
         gb.InterpolationMode = System.Drawing.Drawing2D.InterpolationMode.HighQualityBicubic
-        gb.DrawImage(mgaa, 0, 0, 350, 160)
+        gb.DrawImage(mgaa, 0, 0, 550, 160)
         If fugoa = -1 Then
             ' The minus sign is drawn after the stretch so that it is not doubled in height.
             gb.DrawString("-", fnbig, Brushes.Black, 20, 25)

@@ -101,7 +101,8 @@ Public Class Form64
         rutobun(itnext + 60, 0, "a", "b")
         gg64.DrawImage(rutovas, 50, 240, 350, 200)
         'a/b√ = √(a/b)の事実が表せました。
-
+        gg64.Dispose()
+        If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = mog64
 
     End Sub
@@ -376,8 +377,8 @@ Public Class Form64
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
 
         If sisu > 1 Then
-            sisuix = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + sisuix, 6)
+            sisuix = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             sisuix = 0
         End If

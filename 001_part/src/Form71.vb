@@ -154,6 +154,14 @@ Public Class Form71
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim nn As Integer
         Dim mojilength, rutostartx, rutostarty, dcol, dgyou As Integer
+        ' A problem whose solution was viewed (kaisetu) but never graded (kaitohan) still keeps
+        ' its slot on the sheet. monsu advances here, just as reportmondai would have advanced it
+        ' after grading, before the limit below.
+        If Not kaitohan And kaisetu Then
+            monsu = monsu + 1
+        End If
+        kaitohan = False
+        kaisetu = False
         ' The record sheet has 30 slots (3 columns of 10 rows), so after 30 problems the drill
         ' stops and Form74 is shown.
         If monsu > 30 Then
@@ -161,16 +169,8 @@ Public Class Form71
             Form74.BringToFront()
             Exit Sub
         End If
-        ' A problem whose solution was viewed (kaisetu) but never graded (kaitohan) still keeps
-        ' its slot on the sheet. monsu advances here, just as reportmondai would have advanced it
-        ' after grading.
-        If Not kaitohan And kaisetu Then
-            monsu = monsu + 1
-        End If
-        kaitohan = False
-        kaisetu = False
-        ' han is cleared by the first Enter. Further Enter presses then move focus to Button1
-        ' instead of grading and counting the same problem again.
+        ' han is cleared by grading. Further Enter presses then move focus to Button1 instead of
+        ' grading and counting the same problem again.
         han = True
         Button2.Show()
         Label6.Text = (Integer.Parse(Label6.Text) + 1).ToString
@@ -377,8 +377,11 @@ Public Class Form71
             Dim mpb As Bitmap
             mpb = New Bitmap(Form72.PictureBox1.Image)
             gc.DrawImage(mpb, 0, 0, Form72.PictureBox1.Width, Form72.PictureBox1.Height)
+            mpb.Dispose()
         End If
         gc.DrawImage(mpp, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        gc.Dispose()
+        mpp.Dispose()
         Form72.PictureBox1.Image = canvasall
     End Sub
 
@@ -401,8 +404,11 @@ Public Class Form71
             Dim mpb As Bitmap
             mpb = New Bitmap(Form72.PictureBox1.Image)
             gc.DrawImage(mpb, 0, 0, Form72.PictureBox1.Width, Form72.PictureBox1.Height)
+            mpb.Dispose()
         End If
         gc.DrawImage(mpp, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        gc.Dispose()
+        mpp.Dispose()
         Form72.PictureBox1.Image = canvasall
         monsu += 1
     End Sub
@@ -431,6 +437,7 @@ Public Class Form71
     ''' and that copy is filed on the sheet.
     ''' </summary>
     Public Sub kurikaito()
+        If han = False Then Exit Sub
         Button2.Hide()
         Button1.Show()
         Dim kmanswer As New Bitmap(PictureBox1.Image)
@@ -442,11 +449,14 @@ Public Class Form71
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                gg.Dispose()
+                kmanswer.Dispose()
+                pen.Dispose()
                 Exit Sub
             End If
             ' This is a plain string comparison. The answer must be fully reduced, with no spaces,
-            ' and written in the same "2√15" form.
-            If kota1st = TextBox5.Text Then
+            ' and written in the same "2√15" form. A fraction's numerator alone is not the answer.
+            If kota1st = TextBox5.Text And kota2st = "1" Then
                 gg.FillRectangle(Brushes.LightCyan, 450, 0, 365, 130)
                 kaitogosei()
                 Button1.Focus()
@@ -465,6 +475,9 @@ Public Class Form71
             If TextBox6.Text = "" Or TextBox7.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                gg.Dispose()
+                kmanswer.Dispose()
+                pen.Dispose()
                 Exit Sub
             End If
             ' A denominator of "1" is always refused here. A whole-number answer such as √6 only
@@ -486,6 +499,7 @@ Public Class Form71
         End If
         ' Label6 was already incremented when the problem was shown, so it is not zero here. The
         ' result is Double text; for example 2 correct out of 3 shows "66.6666666666667".
+        han = False
         Label10.Text = (((Integer.Parse(Label8.Text) * 100) / (Integer.Parse(Label6.Text))).ToString)
         If uekai = 3 Then
             xxp = TextBox5.Text.IndexOf("√")
@@ -539,6 +553,8 @@ Public Class Form71
                 gg.DrawString(TextBox6.Text, fnt, Brushes.Black, 450 + dnum, 70)
             End If
         End If
+        gg.Dispose()
+        pen.Dispose()
         PictureBox1.Image = kmanswer
         PictureBox1.BringToFront()
         kaitohan = True
@@ -553,7 +569,6 @@ Public Class Form71
                 Button1.Focus()
                 Exit Sub
             End If
-            han = False
             kurikaito()
         End If
         ' Same √ entry as in TextBox7, but Top 137 puts the bar over this single-line box.
@@ -615,7 +630,6 @@ Public Class Form71
                 Button1.Focus()
                 Exit Sub
             End If
-            han = False
             kurikaito()
         End If
         If e.KeyCode = Keys.Divide Then
@@ -644,7 +658,6 @@ Public Class Form71
                 Button1.Focus()
                 Exit Sub
             End If
-            han = False
             kurikaito()
         End If
         If e.KeyCode = Keys.Divide Then
@@ -871,8 +884,8 @@ Public Class Form71
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            itic = 7
-            g.DrawString("2", fnsisu, Brushes.Black, (27 * ssn.Length) + 38 + itic, 6)
+            itic = 22
+            g.DrawString("2", fnsisu, Brushes.Black, (27 * ssn.Length) + 38 + 7, 6)
         Else
             itic = 0
         End If
@@ -1088,7 +1101,6 @@ Public Class Form71
         itib2 = Math.Abs(usn.Length + musn.Length - ssn.Length - mssn.Length) * 27 / 2
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If (usn.Length + musn.Length) > (ssn.Length + mssn.Length) Then
-            gb.DrawString(musn, fnbig, Brushes.Black, 0, 0)
             '分子文字数中央
             If usn = "" Then
                 itix2 = (27 * mnagasa.Length + 20 + 38 + 5 - 27 * musn.Length) / 2
@@ -1122,7 +1134,7 @@ Public Class Form71
             End If
             '分母
             If ssn = "" Then
-                itix2 = (27 * mnagasa.Length + 20 + 38 + 5 - 27 * musn.Length) / 2
+                itix2 = (27 * mnagasa.Length + 20 + 38 + 5 - 27 * mssn.Length) / 2
                 gb.DrawString(mssn, fnbig, Brushes.Black, itix2, 55)
             Else
                 gb.DrawString(mssn, fnbig, Brushes.Black, 0, 55)

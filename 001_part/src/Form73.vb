@@ -41,6 +41,7 @@ Public Class Form73
         ' The image is scaled to 300×60, but img13 is only 214×57, so the right and bottom edges
         ' are cropped to fit PictureBox2.
         g13.DrawImage(img8, 0, 0, 300, 60)
+        img8.Dispose()
         PictureBox2.Image = img13
 
         Label1.Text = ""
@@ -336,7 +337,7 @@ Public Class Form73
         Dim img As New Bitmap(200, 100)
         Dim g As Graphics = Graphics.FromImage(img)
 
-        Label6.Text = "平方根の乗法"
+        Label6.Text = "平方根の除法"
         Label7.Text = "a>0,b>0のとき"
         ggb.FillRectangle(Brushes.White, 0, 0, 100, 100)
         Dim yy As Integer
@@ -353,6 +354,7 @@ Public Class Form73
         g.FillRectangle(Brushes.Blue, PictureBox3.Width - 5, 5, PictureBox3.Width, 160)
 
         g.FillRectangle(Brushes.Blue, 0, PictureBox3.Height - 5, PictureBox3.Width - 5, PictureBox3.Height)
+        g.Dispose()
         PictureBox3.Image = img
         ggb.FillRectangle(Brushes.White, 0, 0, 450, 100)
 
@@ -522,8 +524,8 @@ Public Class Form73
         Dim scole As Integer
         If sisu > 1 Then
 
-            scole = 7
-            g.DrawString("2", fnsisu, Brushes.Black, ssn.Length * 27 + 38 + scole, 6)
+            scole = 22
+            g.DrawString("2", fnsisu, Brushes.Black, ssn.Length * 27 + 38 + 7, 6)
         Else
             scole = 0
         End If
@@ -800,9 +802,8 @@ Public Class Form73
         g.DrawString(")", fnbig, Brushes.Black, xif, 0)
 
         gb.InterpolationMode = InterpolationMode.HighQualityBicubic
-        ' This stretch covers only the left 350 px of mgbb, and also narrows the parentheses and
-        ' root sign to 350/550 of their width.
-        gb.DrawImage(mgaa, 0, 0, 350, 160)
+        ' This stretch doubles the height only, so the parentheses and root sign keep their width.
+        gb.DrawImage(mgaa, 0, 0, 550, 160)
 
         'マイナス
         If fugoa = -1 Then gb.DrawString("-", fnbig, Brushes.Black, 20, 25)

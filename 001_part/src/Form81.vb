@@ -165,21 +165,21 @@ Public Class Form81
     End Function
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' A problem whose solution was opened without checking never reached reportmondai, so its
+        ' cell is skipped here, before the limit below.
+        If kaitohan = False And kaisetu = True Then
+            monsu = monsu + 1
+        End If
+        kaitohan = False
+        kaisetu = False
         ' monsu past 30 means every cell of the sheet is used.
         If monsu > 30 Then
             Form84.Show()
             Form84.BringToFront()
             Exit Sub
         End If
-        ' A problem whose solution was opened without checking never reached reportmondai, so its
-        ' cell is skipped here.
-        If kaitohan = False And kaisetu = True Then
-            monsu = monsu + 1
-        End If
-        kaitohan = False
-        kaisetu = False
-        ' Lets Enter in an answer box check the answer once. After that Enter only moves focus to
-        ' Button1.
+        ' Lets the answer be checked once, by Enter in an answer box or by Button2. After that
+        ' Enter only moves focus to Button1.
         han = True
         Button2.Show()
         ' Problems shown. This count is the divisor of the rate at 929.
@@ -430,9 +430,11 @@ Public Class Form81
             Dim w As New Bitmap(Form82.PictureBox1.Image)
 
             g1.DrawImage(w, 0, 0, Form82.PictureBox1.Width, Form82.PictureBox1.Height)
-
+            w.Dispose()
         End If
         g1.DrawImage(c1, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g1.Dispose()
+        c1.Dispose()
         Form82.PictureBox1.Image = canvasall
     End Sub
     Private Sub Button5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button5.Click
@@ -458,9 +460,11 @@ Public Class Form81
             Dim w As New Bitmap(Form82.PictureBox1.Image)
 
             g1.DrawImage(w, 0, 0, Form82.PictureBox1.Width, Form82.PictureBox1.Height)
-
+            w.Dispose()
         End If
         g1.DrawImage(c1, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g1.Dispose()
+        c1.Dispose()
         Form82.PictureBox1.Image = canvasall
         monsu = monsu + 1
     End Sub
@@ -482,6 +486,7 @@ Public Class Form81
     End Sub
     Sub kurikaito()
         Dim gg As Graphics
+        If han = False Then Exit Sub
         Button2.Hide()
         Button1.Show()
         Dim c As New Bitmap(PictureBox1.Image)
@@ -492,10 +497,14 @@ Public Class Form81
             If TextBox5.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
+                gg.Dispose()
+                c.Dispose()
+                pp.Dispose()
                 Exit Sub
             End If
-            ' Whole-number mode compares only kota1st with the single box.
-            If kota1st = TextBox5.Text Then
+            ' Whole-number mode compares kota1st with the single box, and holds only for an
+            ' answer whose denominator is 1.
+            If kota1st = TextBox5.Text And kota2st = "1" Then
                 ' Colours the answer area of the marked copy: cyan for right, yellow for wrong.
                 gg.FillRectangle(Brushes.LightCyan, 450, 0, 365, 130)
                 kaitogosei()
@@ -515,7 +524,9 @@ Public Class Form81
             If TextBox6.Text = "" Or TextBox7.Text = "" Then
                 Button1.Hide()
                 Button2.Show()
-
+                gg.Dispose()
+                c.Dispose()
+                pp.Dispose()
                 Exit Sub
             End If
             ' A fraction whose denominator is typed as "1" is always marked wrong. Answers with
@@ -537,6 +548,7 @@ Public Class Form81
         End If
         ' The rate is a Double rendered as text. For example, 2 right out of 3 shows
         ' 66.6666666666667.
+        han = False
         Label10.Text = (Integer.Parse(Label8.Text) * 100 / Integer.Parse(Label6.Text)).ToString
         Dim ten, ss, len, Hankei As Integer
         Dim chahu, s1 As String
@@ -590,6 +602,8 @@ Public Class Form81
 
             End If
         End If
+        gg.Dispose()
+        pp.Dispose()
         PictureBox1.Image = c
         PictureBox1.BringToFront()
         kaitohan = True
@@ -601,7 +615,6 @@ Public Class Form81
             If han = False Then
                 Button1.Focus()
             Else
-                han = False
                 kurikaito()
 
             End If
@@ -673,7 +686,6 @@ Public Class Form81
             If han = False Then
                 Button1.Focus()
             Else
-                han = False
                 kurikaito()
             End If
         End If
@@ -714,7 +726,6 @@ Public Class Form81
             If han = False Then
                 Button1.Focus()
             Else
-                han = False
                 kurikaito()
             End If
         End If
@@ -934,8 +945,8 @@ Public Class Form81
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            plus = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + plus, 6)
+            plus = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             plus = 0
         End If
@@ -1145,7 +1156,6 @@ Public Class Form81
         sus = (Math.Abs(usn.Length + musn.Length - ssn.Length - mssn.Length) * 27) / 2
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
-            gb.DrawString(musn, fnbig, Brushes.Black, 0, 0)
             If usn = "" Then
                 iti = ((27 * suu.Length + 20 + 38 + 5) - (27 * musn.Length)) / 2
                 gb.DrawString(musn, fnbig, Brushes.Black, iti, 0)

@@ -34,6 +34,7 @@ Public Class Form83
         ' Drawn 300×60 into a 214×57 bitmap, so the right and bottom edges of the copy are cut
         ' off.
         g13.DrawImage(img13a, 0, 0, 300, 60)
+        img13a.Dispose()
         PictureBox2.Image = img13
         ' Clears the designer placeholder texts. The "=" labels appear only once Button1 draws the
         ' matching rows.
@@ -185,7 +186,6 @@ Public Class Form83
 
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
-            gb.DrawString(musn, fnbig, Brushes.Black, 0, 0)
             If usn = "" Then
                 ' Centres a lone coefficient across the full fraction width, where the bar length
                 ' is 27×maxn.Length + 63.
@@ -217,7 +217,7 @@ Public Class Form83
                 gb.DrawLine(rutopen, 38 + dx0 + musn.Length * 27, 5, 27 * usn.Length + 20 + 38 + dx0 + musn.Length * 27, 5)
             End If
             If ssn = "" Then
-                dx2 = (27 * maxn.Length + 20 + 38 + 5 - 27 * musn.Length) / 2
+                dx2 = (27 * maxn.Length + 20 + 38 + 5 - 27 * mssn.Length) / 2
                 gb.DrawString(mssn, fnbig, Brushes.Black, dx2, 55)
             Else
                 gb.DrawString(mssn, fnbig, Brushes.Black, 0, 55)
@@ -405,7 +405,7 @@ Public Class Form83
         Dim img10 As New Bitmap(200, 100)
         Dim g10 As Graphics = Graphics.FromImage(img10)
         Dim ix, iy As Integer
-        Label6.Text = "平方根の乗法"
+        Label6.Text = "平方根の除法"
         Label7.Text = "a>0,b>0のとき"
         ggb.FillRectangle(Brushes.White, 0, 0, 100, 100)
         ix = rutobun2(50, 0, "a", "b")
@@ -419,6 +419,7 @@ Public Class Form83
         g10.FillRectangle(Brushes.Blue, 0, 0, 5, PictureBox3.Height)
         g10.FillRectangle(Brushes.Blue, PictureBox3.Width - 5, 5, PictureBox3.Width, 160)
         g10.FillRectangle(Brushes.Blue, 0, PictureBox3.Height - 5, PictureBox3.Width - 5, PictureBox3.Height)
+        g10.Dispose()
         PictureBox3.Image = img10
         ' Whitens the area jyouhou used, so the first step drawn by Button1_Click starts on a
         ' blank sheet.
@@ -524,8 +525,8 @@ Public Class Form83
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            dy = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + dy, 6)
+            dy = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             dy = 0
         End If
@@ -702,7 +703,7 @@ Public Class Form83
         dx1 = 38 + 27 * maxn.Length + 17 + 20 + dx6
         g.DrawString(")", fnbig, Brushes.Black, dx1, 0)
         gb.InterpolationMode = InterpolationMode.HighQualityBicubic
-        gb.DrawImage(mgaa, 0, 0, 350, 160)
+        gb.DrawImage(mgaa, 0, 0, 550, 160)
         If fugoa = -1 Then
             gb.DrawString("-", fnbig, Brushes.Black, 20, 25)
         Else

@@ -151,18 +151,18 @@ Public Class Form91
     End Function
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        ' A problem closed with 解答 (kaisetu) and never checked (kaitohan) did not advance monsu
+        ' in reportmondai. Advancing it here, before the limit below, gives the next problem a
+        ' fresh cell on the sheet.
+        If kaitohan = False And kaisetu = True Then monsu = monsu + 1
+        kaitohan = False
+        kaisetu = False
         If monsu > 30 Then
             Form94.Show()
             Form94.BringToFront()
         Else
-            ' A problem closed with 解答 (kaisetu) and never checked (kaitohan) did not advance
-            ' monsu in reportmondai. Advancing it here gives the next problem a fresh cell on the
-            ' sheet.
-            If kaitohan = False And kaisetu = True Then monsu = monsu + 1
-            kaitohan = False
-            kaisetu = False
-            ' han lets only the first Enter in an answer box check the answer. Later Enters just
-            ' move focus to Button1.
+            ' han lets the answer be checked once, by Enter in an answer box or by Button2. Later
+            ' Enters just move focus to Button1.
             han = True
 
             Button2.Show()
@@ -289,8 +289,8 @@ Public Class Form91
 
             soto = 1
             ''ルートの中の数の２乗の約数を探す
-            For i = 1 To 40 + 1
-                ' Takes the largest i up to 41 with i² dividing fa2·ba2, then naka =
+            For i = 1 To 100
+                ' Takes the largest i up to 100 with i² dividing fa2·ba2, then naka =
                 ' fa2·ba2/soto². This rationalises √fa2/√ba2 into √(fa2·ba2)/ba2. Example: fa2 =
                 ' ba2 = 2 gives soto 2 and naka 1.
                 If (fa2 * ba2) Mod (i ^ 2) = 0 Then
@@ -468,10 +468,13 @@ Public Class Form91
         If Form92.PictureBox1.Image IsNot Nothing Then
             Dim bmmaeno As New Bitmap(Form92.PictureBox1.Image)
             g.DrawImage(bmmaeno, 0, 0, Form92.PictureBox1.Width, Form92.PictureBox1.Height)
+            bmmaeno.Dispose()
         End If
 
         ''縮小して記録表に描く
         g.DrawImage(bmp, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.Dispose()
+        bmp.Dispose()
         Form92.PictureBox1.Image = canvasall
     End Sub
 
@@ -508,10 +511,13 @@ Public Class Form91
         If Form92.PictureBox1.Image IsNot Nothing Then
             Dim bmmaeno As New Bitmap(Form92.PictureBox1.Image)
             g.DrawImage(bmmaeno, 0, 0, Form92.PictureBox1.Width, Form92.PictureBox1.Height)
+            bmmaeno.Dispose()
         End If
 
         ''縮小して記録表に描く
         g.DrawImage(bmp, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.Dispose()
+        bmp.Dispose()
         Form92.PictureBox1.Image = canvasall
         monsu = monsu + 1
     End Sub
@@ -539,6 +545,8 @@ Public Class Form91
     ''' correct, yellow for wrong), redraws the typed answer there, and records it.
     ''' </summary>
     Sub kurikaito()
+        ' Checks once per problem: han is set by Button1_Click and cleared below.
+        If han = False Then Return
         Button2.Hide()
         Button1.Show()
 
@@ -555,12 +563,15 @@ Public Class Form91
 
                 Button1.Hide()
                 Button2.Show()
+                g2.Dispose()
+                bmp2.Dispose()
+                myPen_one.Dispose()
                 Return
             End If
 
             ' This is an exact string match with kota1st, so spaces or an unreduced form count as
-            ' wrong.
-            If kota1st = TextBox5.Text Then
+            ' wrong. It holds only for an answer whose denominator is 1.
+            If kota1st = TextBox5.Text And kota2st = "1" Then
                 g2.FillRectangle(Brushes.LightCyan, 450, 0, 365, 130)
                 Call kaitogosei()
                 Button1.Focus()
@@ -583,7 +594,9 @@ Public Class Form91
 
                 Button1.Hide()
                 Button2.Show()
-
+                g2.Dispose()
+                bmp2.Dispose()
+                myPen_one.Dispose()
                 Return
             End If
 
@@ -606,6 +619,7 @@ Public Class Form91
                 End If
             End If
         End If
+        han = False
         '成績計算
         Label10.Text = ((Integer.Parse((Label8.Text)) * 100) / Integer.Parse((Label6.Text))).ToString
 
@@ -670,6 +684,8 @@ Public Class Form91
         End If
 
 
+        g2.Dispose()
+        myPen_one.Dispose()
         PictureBox1.Image = bmp2
         PictureBox1.BringToFront()
 
@@ -683,8 +699,6 @@ Public Class Form91
     Private Sub TextBox5_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox5.KeyDown
         If e.KeyCode = Keys.Enter Then
             If han = True Then
-                han = False
-
                 Call kurikaito()
             Else
                 Button1.Focus()
@@ -756,7 +770,6 @@ Public Class Form91
     Private Sub TextBox6_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox6.KeyDown
         If e.KeyCode = Keys.Enter Then
             If han = True Then
-                han = False
                 Call kurikaito()
             Else
                 Button1.Focus()
@@ -798,7 +811,6 @@ Public Class Form91
     Private Sub TextBox7_KeyDown(sender As Object, e As KeyEventArgs) Handles TextBox7.KeyDown
         If e.KeyCode = Keys.Enter Then
             If han = True Then
-                han = False
                 Call kurikaito()
             Else
 
@@ -1047,8 +1059,8 @@ Public Class Form91
         Dim fk As Integer
         ''指数
         If sisu > 1 Then
-            fk = 7
-            g.DrawString("2", fnsisu, Brushes.Black, (27 * ssn.Length + 38 + fk), 6)
+            fk = 22
+            g.DrawString("2", fnsisu, Brushes.Black, (27 * ssn.Length + 38 + 7), 6)
         Else
             fk = 0
         End If
@@ -1319,7 +1331,6 @@ Public Class Form91
 
         '２行
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
-            gb.DrawString(musn, fnbig, Brushes.Black, 0 + 0, 0)
             If usn = "" Then
                 Dim idwarf As Integer
                 idwarf = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
@@ -1355,7 +1366,7 @@ Public Class Form91
             End If
             If ssn = "" Then
                 Dim idwarf As Integer
-                idwarf = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
+                idwarf = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * mssn.Length)) / 2
                 gb.DrawString(mssn, fnbig, Brushes.Black, idwarf, 55 + 0)
             Else
                 gb.DrawString(mssn, fnbig, Brushes.Black, 0, 55)

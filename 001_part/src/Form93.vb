@@ -35,6 +35,7 @@ Public Class Form93
         g13.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         ' The image is drawn at 300×60 into a 214×57 bitmap, so only its top-left 214×57 is kept.
         g13.DrawImage(tm, 0, 0, 300, 60)
+        tm.Dispose()
         PictureBox2.Image = img13
         Label1.Text = ""
         Label2.Text = ""
@@ -226,7 +227,6 @@ Public Class Form93
         siita = Math.Abs((usn.Length + musn.Length - ssn.Length - mssn.Length)) * 27 / 2
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
-            gb.DrawString(musn, fnbig, Brushes.Black, 0, 0)
             If usn = "" Then
                 itox = (27 * bsaisyo.Length + 20 + 38 + 5 - 27 * musn.Length) / 2
                 gb.DrawString(musn, fnbig, Brushes.Black, itox, 0)
@@ -257,7 +257,7 @@ Public Class Form93
 
             End If
             If ssn = "" Then
-                itox = (27 * bsaisyo.Length + 20 + 38 + 5 - 27 * musn.Length) / 2
+                itox = (27 * bsaisyo.Length + 20 + 38 + 5 - 27 * mssn.Length) / 2
                 gb.DrawString(mssn, fnbig, Brushes.Black, itox, 55)
 
             Else
@@ -451,7 +451,7 @@ Public Class Form93
         Dim tttmp As New Bitmap(200, 100)
         Dim ttg As Graphics = Graphics.FromImage(tttmp)
         Dim suuteki As Integer
-        Label6.Text = "平方根の乗法"
+        Label6.Text = "平方根の除法"
         Label7.Text = "a>0,b>0のとき"
         ggb.FillRectangle(Brushes.White, 0, 0, 100, 100)
         ' For "a" over "b", rutobun2 returns 38 + 27 + 20 = 85, so "=" goes at x 155 and the
@@ -468,6 +468,7 @@ Public Class Form93
         ttg.FillRectangle(Brushes.Blue, 0, 0, 5, PictureBox3.Height)
         ttg.FillRectangle(Brushes.Blue, PictureBox3.Width - 5, 5, PictureBox3.Width, 160)
         ttg.FillRectangle(Brushes.Blue, 0, PictureBox3.Height - 5, PictureBox3.Width - 5, PictureBox3.Height)
+        ttg.Dispose()
         PictureBox3.Image = tttmp
         ggb.FillRectangle(Brushes.White, 0, 0, 450, 100)
     End Sub
@@ -576,8 +577,8 @@ Public Class Form93
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            siita = 7
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + siita, 6)
+            siita = 22
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
             siita = 0
         End If
@@ -767,8 +768,8 @@ Public Class Form93
             itox = 38 + 27 * bsaisyo.Length + 17 + 20 + buhin
             g.DrawString(")", fnbig, Brushes.Black, itox, 0)
             gb.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
-            ' Only the left 350 px of mgbb are refreshed from mgaa here.
-            gb.DrawImage(mgaa, 0, 0, 350, 160)
+            ' All 550 px of mgbb are refreshed from mgaa here, doubled in height only.
+            gb.DrawImage(mgaa, 0, 0, 550, 160)
             If fugoa = -1 Then
                 ' The minus sign is drawn after stretching so it keeps normal size and sits at the
                 ' height of the fraction bar.

@@ -1,6 +1,6 @@
 Imports System.Drawing.Imaging
 Public Class Form94
-    Declare Function timeGetTime Lib "winmm.dll" () As Long
+    Declare Function timeGetTime Lib "winmm.dll" () As UInteger
     Private Sub Wait(ByVal waittime As Long)
 
         Dim StartTime As Long = timeGetTime()
@@ -52,6 +52,8 @@ Public Class Form94
         ' bm may only be disposed after the loop, because each step draws from it.
         bm.Dispose()
         gr.Dispose()
+        g.Dispose()
+        ia.Dispose()
 
         Dim result As DialogResult = MessageBox.Show("・続ける時は，「はい」を" & vbLf & "　ただし，記録は消去されます。" & vbLf & vbLf & "・終了するときは「いいえ」を" & vbLf & "　ただし，関係のフォームは全てクローズされます。", "", MessageBoxButtons.YesNo, MessageBoxIcon.Information)
         If result = DialogResult.Yes Then
