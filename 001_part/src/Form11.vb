@@ -396,7 +396,7 @@ Public Class Form11
                 If tori = muki Then  '重複を防ぐ
                     muki -= 1
                     If muki = neko Then
-                        muki -= 1
+                        muki += 2
                     End If
                 End If
 

@@ -1,3 +1,4 @@
+Imports System.Reflection
 Imports 平方根.My
 
 Public Class DrillTests
@@ -10,6 +11,42 @@ Public Class DrillTests
     Private Shared Function Find(f As Control, name As String) As Object
         Return f.Controls.Find(name, True).Single()
     End Function
+
+    ''' <summary>Gives the drill's own rnd the draws listed for each upper bound, in turn.</summary>
+    Private Shared Sub Script(drill As Object, draws As Dictionary(Of Integer, Integer()))
+        drill.GetType().GetField("rnd", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(drill, New Draws(draws))
+    End Sub
+
+    Private Class Draws
+        Inherits Random
+        Private ReadOnly lists As Dictionary(Of Integer, Integer())
+        Private ReadOnly taken As New Dictionary(Of Integer, Integer)
+
+        Public Sub New(lists As Dictionary(Of Integer, Integer()))
+            Me.lists = lists
+        End Sub
+
+        Public Overrides Function [Next](minValue As Integer, maxValue As Integer) As Integer
+            If Not lists.ContainsKey(maxValue) Then Return MyBase.Next(minValue, maxValue)
+            Dim n = If(taken.ContainsKey(maxValue), taken(maxValue), 0)
+            taken(maxValue) = n + 1
+            Return lists(maxValue)(n Mod lists(maxValue).Length)
+        End Function
+    End Class
+
+    ''' <summary>How dark a pixel looks over a white ground, from 0 (black) to 1.</summary>
+    Private Shared Function Shade(c As Color) As Single
+        Return 1 - c.A / 255.0F * (1 - c.GetBrightness())
+    End Function
+
+    ''' <summary>Makes the next problem, as Button1 does.</summary>
+    Private Shared Sub NextProblem(drill As Control)
+        Ui.Raise(Find(drill, "Button1"), "OnClick", EventArgs.Empty)
+    End Sub
+
+    Private Shared Sub PressEnter(drill As Control, name As String)
+        Ui.Raise(Find(drill, name), "OnKeyDown", New KeyEventArgs(Keys.Enter))
+    End Sub
 
     Private Shared Function Scores(drill As Control) As String()
         Return {Find(drill, "Label6").Text, Find(drill, "Label8").Text, Find(drill, "Label13").Text}
@@ -32,9 +69,12 @@ Public Class DrillTests
     ''' anywhere for n = 0.
     ''' </summary>
     Private Shared Function Inked(picture As PictureBox, Optional n As Integer = 0) As Boolean
+        If picture.Image Is Nothing Then Return False
+        Return Inked(picture, If(n = 0, New Rectangle(Point.Empty, picture.Image.Size), New Rectangle(((n - 1) \ 10) * 250 + 3, ((n - 1) Mod 10) * 50 + 3, 194, 44)))
+    End Function
+
+    Private Shared Function Inked(picture As PictureBox, area As Rectangle) As Boolean
         Dim image = CType(picture.Image, Bitmap)
-        If image Is Nothing Then Return False
-        Dim area = If(n = 0, New Rectangle(Point.Empty, image.Size), New Rectangle(((n - 1) \ 10) * 250 + 3, ((n - 1) Mod 10) * 50 + 3, 194, 44))
         For x = area.Left To area.Right - 1 Step 2
             For y = area.Top To area.Bottom - 1 Step 2
                 Dim c = image.GetPixel(x, y)
@@ -77,11 +117,16 @@ Public Class DrillTests
         Ui.Run(Sub()
                    Dim drill = Form(drillModule * 10 + 1)
                    drill.Show()
+                   PressEnter(drill, "Button1")
                    Find(drill, "Button1").PerformClick()
                    Find(drill, "Button2").PerformClick()
                    Assert.Equal({"1", "0", "0"}, Scores(drill))
 
                    AnswerRight(drill)
+                   Assert.Equal({"1", "1", "0"}, Scores(drill))
+                   ' Enter after grading, in the answer box or on Button1, does not grade again.
+                   PressEnter(drill, If(drill.uekai = 2, "TextBox6", "TextBox5"))
+                   PressEnter(drill, "Button1")
                    Assert.Equal({"1", "1", "0"}, Scores(drill))
 
                    Find(drill, "Button1").PerformClick()
@@ -107,7 +152,16 @@ Public Class DrillTests
                    Dim explanation = Form(drillModule * 10 + 3)
                    Assert.True(explanation.Visible)
                    Find(explanation, "Button1").PerformClick()
-                   Assert.True(Inked(Find(explanation, "PictureBox1")))
+                   Dim steps As PictureBox = Find(explanation, "PictureBox1")
+                   Assert.True(Inked(steps))
+                   ' Explaining again shows the same steps.
+                   Dim first As New Bitmap(steps.Image)
+                   Find(explanation, "Button1").PerformClick()
+                   For x = 0 To first.Width - 1 Step 2
+                       For y = 0 To first.Height - 1 Step 2
+                           Assert.InRange(Shade(first.GetPixel(x, y)) - Shade(CType(steps.Image, Bitmap).GetPixel(x, y)), -0.5, 0.5)
+                       Next
+                   Next
 
                    Find(explanation, "Button2").PerformClick()
                    Ui.Raise(Find(explanation, "PictureBox3"), "OnClick", EventArgs.Empty)
@@ -116,6 +170,71 @@ Public Class DrillTests
                    Assert.True(card.Visible)
                    Assert.True(Form(If(drillModule <= 5, 14, 17)).Visible)
                    Assert.True(Form(16).Visible)
+               End Sub)
+    End Sub
+
+    <Theory, InlineData(7), InlineData(8), InlineData(9)>
+    Public Sub TakesAFractionOnlyWithItsDenominator(drillModule As Integer)
+        Ui.Run(Sub()
+                   Dim drill = Form(drillModule * 10 + 1)
+                   drill.Show()
+                   Do
+                       NextProblem(drill)
+                   Loop While drill.kota2st = "1"
+                   Find(drill, "Button5").PerformClick()
+                   Find(drill, "TextBox5").Text = drill.kota1st
+                   Find(drill, "Button2").PerformClick()
+                   Assert.Equal("1", Find(drill, "Label13").Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MultipliesThreeDifferentPrimes()
+        Ui.Run(Sub()
+                   Dim drill = Form(11)
+                   drill.Show()
+                   ' sosuform(43) gives the indices 2, 3, 3 in turn: √2×√3×√3 bumped apart.
+                   Script(drill, New Dictionary(Of Integer, Integer()) From {{43, {0, 11, 11}}})
+                   Do
+                       NextProblem(drill)
+                   Loop Until drill.monpattern = 7 AndAlso drill.fa1 = 2 AndAlso drill.fa2 = 3
+                   Assert.Equal({2, 5, 3}, {drill.fa1, drill.ba1, drill.fa2})
+                   Assert.Equal("√30", drill.kota1st)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MultipliesRootsIntoTheirLowestTerms()
+        Ui.Run(Sub()
+                   Dim drill = Form(41)
+                   drill.Show()
+                   ' Always the second pattern, two roots of 2 to 99.
+                   Script(drill, New Dictionary(Of Integer, Integer()) From {{5, {4}}})
+                   For problem = 1 To 300
+                       NextProblem(drill)
+                       Dim radicand = CInt(Find(drill, "TextBox2").Text)
+                       Assert.False(Enumerable.Range(2, 98).Any(Function(i) radicand Mod (i * i) = 0), drill.kota1st)
+                   Next
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub DividesRootsIntoTheirLowestTermsAndExplainsThem()
+        Ui.Run(Sub()
+                   Dim drill = Form(91)
+                   drill.Show()
+                   Script(drill, New Dictionary(Of Integer, Integer()) From {{5, {3}}, {101, {97}}})
+                   NextProblem(drill)
+                   Assert.Equal({"1", "1"}, {drill.kota1st, drill.kota2st})
+
+                   Script(drill, New Dictionary(Of Integer, Integer()) From {{5, {3}}, {101, {100, 7}}})
+                   NextProblem(drill)
+                   Assert.Equal({"10√7", "7"}, {drill.kota1st, drill.kota2st})
+                   Find(drill, "Button6").PerformClick()
+                   Find(Form(93), "Button1").PerformClick()
+                   ' √100 over √7 starts as 10 over √7: the 10 is drawn once, centred, clear of the
+                   ' left edge.
+                   Assert.False(Inked(Find(Form(93), "PictureBox1"), New Rectangle(0, 9, 16, 28)))
                End Sub)
     End Sub
 
