@@ -39,6 +39,14 @@ Public Class DrillTests
         Return 1 - c.A / 255.0F * (1 - c.GetBrightness())
     End Function
 
+    Private Shared Sub LooksSame(expected As Bitmap, actual As Bitmap)
+        For x = 0 To expected.Width - 1 Step 2
+            For y = 0 To expected.Height - 1 Step 2
+                Assert.InRange(Shade(expected.GetPixel(x, y)) - Shade(actual.GetPixel(x, y)), -0.5, 0.5)
+            Next
+        Next
+    End Sub
+
     ''' <summary>Makes the next problem, as Button1 does.</summary>
     Private Shared Sub NextProblem(drill As Control)
         Ui.Raise(Find(drill, "Button1"), "OnClick", EventArgs.Empty)
@@ -157,11 +165,7 @@ Public Class DrillTests
                    ' Explaining again shows the same steps.
                    Dim first As New Bitmap(steps.Image)
                    Find(explanation, "Button1").PerformClick()
-                   For x = 0 To first.Width - 1 Step 2
-                       For y = 0 To first.Height - 1 Step 2
-                           Assert.InRange(Shade(first.GetPixel(x, y)) - Shade(CType(steps.Image, Bitmap).GetPixel(x, y)), -0.5, 0.5)
-                       Next
-                   Next
+                   LooksSame(first, steps.Image)
 
                    Find(explanation, "Button2").PerformClick()
                    Ui.Raise(Find(explanation, "PictureBox3"), "OnClick", EventArgs.Empty)
@@ -170,6 +174,24 @@ Public Class DrillTests
                    Assert.True(card.Visible)
                    Assert.True(Form(If(drillModule <= 5, 14, 17)).Visible)
                    Assert.True(Form(16).Visible)
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The table of squares draws each row through one scratch strip: the last row, drawn after
+    ''' longer ones, comes out as it does alone.
+    ''' </summary>
+    <Fact>
+    Public Sub TheTableOfSquaresLeavesNothingBehind()
+        Ui.Run(Sub()
+                   Dim squares = Form(16)
+                   squares.Show()
+                   Find(squares, "Button1").PerformClick()
+                   Dim alone As New 平方根.Form16()
+                   alone.nijyou(alone.nijyou(0, 0, "17", "="), 0, "16", "+17+16=256+33=289  である")
+                   Dim rows = GetType(平方根.Form16).GetField("rutovas", BindingFlags.NonPublic Or BindingFlags.Instance)
+                   LooksSame(rows.GetValue(alone), rows.GetValue(squares))
+                   alone.Dispose()
                End Sub)
     End Sub
 
