@@ -46,10 +46,10 @@ Public Class Form8
         Dim m As Long
         Dim n As Long
         Dim max As Long
-        Dim o As Integer
+        Dim kosu As Integer
 
         '個数を数える
-        o = 0
+        kosu = 0
 
         'エラトステネスの篩
         For n = 0 To TextBox1.Text
@@ -121,13 +121,13 @@ Public Class Form8
             ' digits, so a moved block holds at most 7477 + 3 + 7 = 7487 characters.
             If RichTextBox1.Text.Length > 7477 Then
 
-                ' o counts the blocks moved so far and picks the window that receives the next
-                ' one.
-                o = o + 1
+                ' kosu counts the blocks moved so far and picks the window that receives the
+                ' next one.
+                kosu = kosu + 1
                 ' Each case shows the form numbered eight above the count (count 1 goes to Form9,
                 ' count 102 to Form110). It then copies the block there, empties this box so
                 ' collection restarts, and brings this window back in front of the new one.
-                Select Case o
+                Select Case kosu
                     Case 1
                         Form9.Show()
                         Form9.TextBox1.Text = RichTextBox1.Text
@@ -644,7 +644,7 @@ Public Class Form8
 
             ' Updated after every prime, so the label always shows how many primes have been found
             ' so far, including 2.
-            Label1.Text = CStr(n)
+            Label1.Text = n
             If n = TextBox1.Text Then Exit While
         End While
     End Sub
