@@ -245,7 +245,7 @@ Public Class Form13
         Return dotsu
     End Function
     Public Function rutonaka2(itix As Integer, itiy As Integer, fugo As Integer, sn As String) As Integer
-        Dim itix2, itixw As Integer
+        Dim itixw As Integer
         Dim sn2 As String
         Dim itix3
         If sn = "" Then
@@ -276,7 +276,6 @@ Public Class Form13
             Exit Function
         End If
         Dim itiX1 As Integer
-        Dim itiW As Integer
         Dim yoko As Integer
         Dim mojiten As String
         If usn.Length > ssn.Length Then

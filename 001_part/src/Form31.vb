@@ -99,7 +99,7 @@ Public Class Form31
             Dim rnd As New System.Random
             PictureBox1.BringToFront()
 
-            Dim bto, nobetarutox, bunbovero, bunbobero, kaisu, xx, yy As Integer
+            Dim bto, nobetarutox, bunbobero, kaisu, yy As Integer
             Dim rutov(26) As Integer
 
             rutov(1) = 2
@@ -358,9 +358,8 @@ Public Class Form31
     End Sub
 
     Sub kurikaito()
-        Dim cp, cp1, gb As Integer
-        Dim i, sita As Integer
-        Dim a1, a2, ans1, ansx, ansxx As String
+        Dim i As Integer
+        Dim a1, a2 As String
 
         ' A question is checked once: han is set by Button1_Click and cleared below.
         If han = False Then
@@ -558,8 +557,8 @@ Public Class Form31
     End Function
 
     Function rutosoto(ByVal itix As Integer, ByVal itiy As Integer, ByVal nsn As String, ByVal ssn As String, ByVal sisu As Integer) As Integer
-        Dim mutukako, siti As Integer
-        Dim kojitati, kojitati2 As String
+        Dim mutukako As Integer
+        Dim kojitati As String
         If ssn = "" Then
             rutosoto = 0
         Else
@@ -586,8 +585,8 @@ Public Class Form31
     End Function
 
     Function rutosoto2(ByVal itix As Integer, ByVal itiy As Integer, ByVal nsn As String, ByVal ssn As String, ByVal sisu As Integer) As Integer
-        Dim mutukako, siti As Integer
-        Dim kojitati, kojitati2 As String
+        Dim mutukako As Integer
+        Dim kojitati As String
         If nsn = "" Or ssn = "" Then
             rutosoto2 = 0
         Else
@@ -608,7 +607,6 @@ Public Class Form31
     End Function
 
     Function ruto(ByVal itix As Integer, ByVal itiy As Integer, ByVal sn As String) As Integer
-        Dim cptuke As Integer
         If sn = "" Then
             ruto = 0
         Else
@@ -624,7 +622,7 @@ Public Class Form31
     End Function
 
     Function rutokakko(ByVal itix As Integer, ByVal itiy As Integer, ByVal fugoa As Integer, ByVal sn As String, ByVal sisu As Integer) As Integer
-        Dim cptuke, yoko1, yoko2 As Integer
+        Dim yoko1, yoko2 As Integer
         If sn = "" Then
             rutokakko = 0
         Else

@@ -61,7 +61,7 @@ Public Class Form33
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim fa1, fa2, ba1, ba2, fa3, ba3 As Integer
+        Dim fa1, fa2, ba1, ba2 As Integer
 
         'ここは問題用 
         fa1 = Form31.fa1
@@ -150,7 +150,7 @@ Public Class Form33
         If naka1 = 1 And naka2 = 1 Then kakuhoushik = 3
         If naka1 < ba1 And naka2 < ba2 And naka1 <> 1 And naka2 <> 1 Then kakuhoushik = 4
 
-        Dim torui2, bunn2, bunn22 As Integer
+        Dim bunn2, bunn22 As Integer
 
 
         Select Case kakuhoushik

@@ -64,7 +64,7 @@ Public Class Form53
         Dim figurename As String = Form51.f1
         Dim figurename2 As String = Form51.f2
         Dim lastnum As String = Form51.b1
-        Dim itix, itiy As Integer
+        Dim itix As Integer
 
         ' The strip is blanked once before the Select. Case 4 draws its first step without
         ' clearing again, so it relies on this.

@@ -284,8 +284,6 @@ Public Class Form61
             ' right 37 px of the 631 px image untouched.
             ggb.FillRectangle(Brushes.White, 0, 0, 594, 130)
 
-            Dim rutobuy As Integer
-            Dim rutobux As Integer
             Dim mondaix As Integer
             Dim mondaiy As Integer
 

@@ -776,14 +776,11 @@ Public Class Form71
 
     '文字の長さ
     Function dotsu(sss As String) As Integer
-        Dim kome31, kome18, kome15, kome10, kome7 As Integer
+        Dim kome31, kome18, kome15, kome7 As Integer
         Dim kome40 As Integer
         Dim ndotsu As Integer
-        Dim ckake, cwari, ctasu, ctasu2, chiku, chiku2, ctouhou, cfuri, citei, csuji, kutaishochi As Integer
+        Dim ckake, cwari, ctasu, chiku, cfuri, citei, csuji As Integer
         Dim cfullspace As Integer
-        Dim ha31, ha18, ha15, ha10, ha7 As Integer
-        Dim ha40 As Integer
-        Dim hadotsu As Integer
 
         ckake = countchar(sss, "×")
         cwari = countchar(sss, "÷")

@@ -50,7 +50,6 @@ Public Class Form83
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         Dim fa1, fa2, ba1, ba2 As Integer
         Dim f1, f3, b1, b3 As String
-        Dim f4, b4 As String
         Dim soto, naka As Integer
         Dim kota1st, kota2st, kota As String
         ' All inputs come from Form81's default instance, so that form must have set them before
@@ -108,7 +107,7 @@ Public Class Form83
 
     End Sub
     Function bun(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
-        Dim dx0, dx1, dx2 As Integer
+        Dim dx0, dx2 As Integer
         Dim maxn As String
         If usn.Length > ssn.Length Then
             maxn = usn
@@ -137,7 +136,7 @@ Public Class Form83
     End Function
 
     Function rutobun3(itix As Integer, itiy As Integer, musn As String, mssn As String, usn As String, ssn As String) As Integer
-        Dim dx, dx0, dx2, dx3, dx4, dx5, dx6 As Integer
+        Dim dx0, dx2 As Integer
         Dim maxn As String
         ' A "1" is hidden when a radical follows it (1√3 shows as √3). A radicand of "1" is
         ' dropped, leaving the coefficient. When both are "1", only "1" remains. After this, an
@@ -233,7 +232,7 @@ Public Class Form83
         Return dx2
     End Function
     Function rutobun4(itix As Integer, itiy As Integer, musn As String, mssn As String, usn As String) As Integer
-        Dim dx, dx0, dx2, dx3, dx4, dx5, dx6, dy As Integer
+        Dim dx0, dx2, dy As Integer
         Dim maxn As String
         If musn = "1" Then
             musn = ""
@@ -271,7 +270,7 @@ Public Class Form83
         Return dx2
     End Function
     Function rutoyurika1(itix As Integer, itiy As Integer, musn As String, mssn As String, usn As String, ssn As String) As Integer
-        Dim dx, dx0, dx2, dx3, dx4, dx5, dx6, dmx, dmx2 As Integer
+        Dim dx0, dx2, dx4, dx5 As Integer
         Dim maxn As String
         If musn = "1" Then
             musn = ""
@@ -336,7 +335,7 @@ Public Class Form83
         Return dx2
     End Function
     Function rutoyurika(itix As Integer, itiy As Integer, musn As String, mssn As String, usn As String, ssn As String) As Integer
-        Dim dx, dx0, dx2, dx3, dx4, dx5, dx6, dmx, dmx2 As Integer
+        Dim dx0, dx2, dx4, dx5 As Integer
         Dim maxn As String
         If musn = "1" Then
             musn = ""
@@ -404,7 +403,7 @@ Public Class Form83
     Sub jyouhou()
         Dim img10 As New Bitmap(200, 100)
         Dim g10 As Graphics = Graphics.FromImage(img10)
-        Dim ix, iy As Integer
+        Dim ix As Integer
         Label6.Text = "平方根の除法"
         Label7.Text = "a>0,b>0のとき"
         ggb.FillRectangle(Brushes.White, 0, 0, 100, 100)
@@ -435,7 +434,7 @@ Public Class Form83
     End Function
     Function dotsu(sss As String) As Integer
         Dim maka, warukei, tasu, hira, kakko, hikaku As Integer
-        Dim kos, koms, osps, hiras, kakkos, hikakus As Integer
+        Dim kos, koms, osps, hiras, kakkos As Integer
         tasu = countchar(sss, "×")
         warukei = countchar(sss, "÷")
         hikaku = countchar(sss, "＋")
@@ -459,7 +458,7 @@ Public Class Form83
         If sn = "" Then
             rutonaka2 = 0
         Else
-            Dim sn1, ss2 As String
+            Dim sn1 As String
             Dim dd As Object
             ' A negative value is shown as (-x)². dd moves the exponent and the end of the bar to
             ' suit the wider bracketed text.
@@ -517,7 +516,7 @@ Public Class Form83
         Return dx2
     End Function
     Function rutosoto(itix As Integer, itiy As Integer, nsn As String, ssn As String, sisu As Integer) As Integer
-        Dim dx1, dy As Integer
+        Dim dy As Integer
         If ssn = "" Then
             Return 0
         End If
@@ -545,7 +544,7 @@ Public Class Form83
         rutosoto = 38 + 27 * soto.Length + 34 + dy + 27 * ssn.Length
     End Function
     Function rutosoto2(itix As Integer, itiy As Integer, nsn As String, ssn As String, sisu As Integer) As Integer
-        Dim dx1, dy, dz As Integer
+        Dim dy, dz As Integer
         If nsn = "" Or ssn = "" Then
             Return 0
         End If
@@ -572,7 +571,6 @@ Public Class Form83
         rutosoto2 = 38 + 27 * soto.Length + 10 + 18 + 10 + dy - dz
     End Function
     Function ruto4(itix As Integer, itiy As Integer, sn1 As String, sn2 As String, sn3 As String, sn4 As String) As Integer
-        Dim dx1, dy, dz As Integer
         If sn1 = "" Or sn2 = "" Or sn3 = "" Or sn4 = "" Then
             Return 0
         End If
@@ -591,11 +589,10 @@ Public Class Form83
         ruto4 = 38 + 26 * soto.Length + 120 + 5 + 27 - dq
     End Function
     Function ruto3(itix As Integer, itiy As Integer, sn1 As String, sn2 As String, sn3 As String) As Integer
-        Dim dx1, dy, dz As Integer
         If sn1 = "" Or sn2 = "" Or sn3 = "" Then
             Return 0
         End If
-        Dim soto, sott As String
+        Dim soto As String
         soto = sn1 + "×" + sn2 + "×" + sn3
         g.FillRectangle(Brushes.White, 0, 0, 550, 80)
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
@@ -605,7 +602,6 @@ Public Class Form83
         ruto3 = 38 + 27 * soto.Length + 10 + 28 + 22
     End Function
     Function ruto(itix As Integer, itiy As Integer, sn As String) As Integer
-        Dim dx1 As Integer
         If sn = "" Then
             Return 0
         End If
@@ -645,7 +641,7 @@ Public Class Form83
         rutokakko = dx1
     End Function
     Function rutobun(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
-        Dim dx0, dx1, dx2 As Integer
+        Dim dx0, dx2 As Integer
         Dim maxn As String
         If usn.Length > ssn.Length Then
             maxn = usn

@@ -61,7 +61,6 @@ Public Class Form93
         Dim kotasoto As String = Form91.kotasoto
         Dim monpattern As Integer = Form91.monpattern
         Dim saisyoukkata As Integer
-        Dim fsaisyo As Integer
         Dim bsaisyo As Integer
 
         ' Clears only the top 160 rows, which is all one formula uses; the fill is clipped to the
@@ -282,7 +281,6 @@ Public Class Form93
         If musn = "1" Then
             musn = ""
         End If
-        Dim itiko As Integer
         Dim itox As Integer
         Dim syakei As Integer
         Dim ita As Integer
