@@ -656,7 +656,7 @@ Public Class Form11
         End If
 
         ' / gives a Double, so 2 correct out of 3 shows as 66.666…, unrounded.
-        Label10.Text = CStr(CInt(Label8.Text) * 100 / CInt(Label6.Text))  '正解率
+        Label10.Text = CInt(Label8.Text) * 100 / CInt(Label6.Text)  '正解率
         Dim angle, ct As Integer
 
         Dim zikei As Integer = TextBox5.Text.IndexOf("√")

@@ -158,7 +158,7 @@ Public Class Form14
             gb.DrawLine(rutopen, 60 + itc, 54, 27 * ss.Length + 75 + itc, 54)
             ' Centres the shorter string. The halved difference is rounded to Integer, so one
             ' character of difference gives 13.5, stored as 14.
-            itb = Math.Abs((usn.Length - ssn.Length)) * 27 / 2
+            itb = Math.Abs(usn.Length - ssn.Length) * 27 / 2
 
             If usn.Length > ssn.Length Then
                 gb.DrawString(usn, fnbig, Brushes.Black, 58 + itc, 3)
@@ -169,7 +169,7 @@ Public Class Form14
             End If
 
             If sisu > 1 Then
-                gb.DrawString(CStr(sisu), fnsisu, Brushes.Black, 38 + 27 * ss.Length + 55 + itc, 0)
+                gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * ss.Length + 55 + itc, 0)
                 ita = 38 + 27 * ss.Length + 60 + itc
             Else
                 ita = 38 + 27 * ss.Length + 53 + itc
@@ -292,7 +292,7 @@ Public Class Form14
             g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + itc, 0) 'フォント, ブラシ, 位置
             ' For one letter with exponent 2 and no minus this returns 130.
             If sisu > 1 Then
-                g.DrawString(CStr(sisu), fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + itc, 0)
+                g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + itc, 0)
                 ita = 38 + 27 * sn.Length + 65 + itc
             Else
                 ita = 38 + 27 * sn.Length + 45 + itc

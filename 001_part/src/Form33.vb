@@ -455,11 +455,11 @@ matitudaga:
             gb.DrawString(ssn, fnbig, Brushes.Black, 38, 56)
             gb.DrawLine(rutopen, 38, 60, 27 * ssn.Length + 20 + 38, 60)
         End If
-        gb.DrawLine(rutopen, 5, 53, 27 * (ruesa.Length) + 20 + 38 + 10, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * ruesa.Length + 20 + 38 + 10, 53)
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        modoti = 38 + 27 * (ruesa.Length) + 20
+        modoti = 38 + 27 * ruesa.Length + 20
 
         Return modoti
     End Function
@@ -488,10 +488,10 @@ matitudaga:
         End If
 
         g.DrawString(ss, fnbig, Brushes.Black, 27 * ssn.Length + 38 + pst, 0)
-        g.DrawLine(rutopen, 38, 5, 27 * (ss.Length) + 82 + pst + 27 * ssn.Length, 5)
+        g.DrawLine(rutopen, 38, 5, 27 * ss.Length + 82 + pst + 27 * ssn.Length, 5)
         ggb.DrawImage(mgaa, itix, itiy)
 
-        Dim modoti As Integer = 38 + 27 * (ss.Length) + 34 + pst + 27 * ssn.Length
+        Dim modoti As Integer = 38 + 27 * ss.Length + 34 + pst + 27 * ssn.Length
 
         Return modoti
 
@@ -641,7 +641,7 @@ matitudaga:
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        modoti = 38 + 27 * (ruesa.Length) + 15
+        modoti = 38 + 27 * ruesa.Length + 15
 
         Return modoti
     End Function

@@ -518,7 +518,7 @@ Public Class Form41
 
         g.Dispose()
         kpen.Dispose()
-        PictureBox1.Image = (tango1)
+        PictureBox1.Image = tango1
         PictureBox1.BringToFront()
 
         kaitohan = True
@@ -822,7 +822,7 @@ Public Class Form41
         g.DrawLine(rutopen, 58 + sisu2, 5, 27 * sn.Length + 73 + sisu2, 5)
         g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + sisu2, 0)
         If sisu > 1 Then
-            g.DrawString(CStr(sisu), fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + sisu2, 0)
+            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + sisu2, 0)
             tango = 38 + 27 * sn.Length + 65 + sisu2
         Else
             tango = 38 + 27 * sn.Length + 45 + sisu2

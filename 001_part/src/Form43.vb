@@ -408,7 +408,7 @@ Public Class Form43
         l10 = countchar(sss, "　")
         Dim l12 As Integer = l10
         Dim l14 As Integer = sss.Length - l4 - l8All - l11 - l12
-        dotsu = l14 * 30 + (l4) * 31 + l8All * 18 + l11 * 15 + l12 * 40 + 7
+        dotsu = l14 * 30 + l4 * 31 + l8All * 18 + l11 * 15 + l12 * 40 + 7
 
     End Function
     ''' <summary>

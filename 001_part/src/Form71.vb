@@ -367,7 +367,7 @@ Public Class Form71
         ' problem picture.
         monsuy = monsu Mod 10
         If monsuy = 0 Then monsuy = 10
-        monsux = CInt(Math.Ceiling(monsu / 10))
+        monsux = Math.Ceiling(monsu / 10)
         Dim mpp As Bitmap
         ' Copies PictureBox1.Image, so Button1_Click must set that image before calling this.
         mpp = New Bitmap(PictureBox1.Image)
@@ -395,7 +395,7 @@ Public Class Form71
         End If
         monsuy = monsu Mod 10
         If monsuy = 0 Then monsuy = 10
-        monsux = CInt(Math.Ceiling(monsu / 10))
+        monsux = Math.Ceiling(monsu / 10)
         Dim mpp As Bitmap
         mpp = New Bitmap(PictureBox1.Image)
         Dim gc As Graphics = Graphics.FromImage(canvasall)
@@ -500,7 +500,7 @@ Public Class Form71
         ' Label6 was already incremented when the problem was shown, so it is not zero here. The
         ' result is Double text; for example 2 correct out of 3 shows "66.6666666666667".
         han = False
-        Label10.Text = (((Integer.Parse(Label8.Text) * 100) / (Integer.Parse(Label6.Text))).ToString)
+        Label10.Text = ((Integer.Parse(Label8.Text) * 100) / Integer.Parse(Label6.Text)).ToString
         If uekai = 3 Then
             xxp = TextBox5.Text.IndexOf("√")
             ' Assumes about 29 px per character in the 39.75-point text box font. dcol is where

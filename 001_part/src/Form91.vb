@@ -167,7 +167,7 @@ Public Class Form91
 
             Button2.Show()
             ''問題数に１加える
-            Label6.Text = (Integer.Parse((Label6.Text)) + 1).ToString()
+            Label6.Text = (Integer.Parse(Label6.Text) + 1).ToString()
 
             ''答え入力Boxを空に，問題ボタンを消す
             TextBox5.Text = ""
@@ -457,7 +457,7 @@ Public Class Form91
         If monsuy = 0 Then
             monsuy = 10
         End If
-        monsux = CInt(Math.Ceiling(monsu / 10))
+        monsux = Math.Ceiling(monsu / 10)
 
         '問題の画像
         Dim bmp As New Bitmap(PictureBox1.Image)
@@ -500,7 +500,7 @@ Public Class Form91
         If monsuy = 0 Then
             monsuy = 10
         End If
-        monsux = CInt(Math.Ceiling(monsu / 10))
+        monsux = Math.Ceiling(monsu / 10)
 
         '答え合わせ後の画像
         Dim bmp As New Bitmap(PictureBox1.Image)
@@ -575,12 +575,12 @@ Public Class Form91
                 g2.FillRectangle(Brushes.LightCyan, 450, 0, 365, 130)
                 Call kaitogosei()
                 Button1.Focus()
-                Label8.Text = (Integer.Parse((Label8.Text)) + 1).ToString()
+                Label8.Text = (Integer.Parse(Label8.Text) + 1).ToString()
             Else
 
                 g2.FillRectangle(Brushes.Yellow, 450, 0, 365, 130)
                 Call kaitogomati()
-                Label13.Text = (Integer.Parse((Label13.Text)) + 1).ToString()
+                Label13.Text = (Integer.Parse(Label13.Text) + 1).ToString()
                 If CheckBox1.Checked Then
                     Form93.Show()
                     Form93.Focus()
@@ -607,12 +607,12 @@ Public Class Form91
                 g2.FillRectangle(Brushes.LightCyan, 450, 0, 365, 130)
                 Call kaitogosei()
                 Button1.Focus()
-                Label8.Text = (Integer.Parse((Label8.Text)) + 1).ToString()
+                Label8.Text = (Integer.Parse(Label8.Text) + 1).ToString()
             Else
 
                 g2.FillRectangle(Brushes.Yellow, 450, 0, 365, 130)
                 Call kaitogomati()
-                Label13.Text = (Integer.Parse((Label13.Text)) + 1).ToString()
+                Label13.Text = (Integer.Parse(Label13.Text) + 1).ToString()
                 If CheckBox1.Checked Then
                     Form93.Show()
                     Form93.Focus()
@@ -621,7 +621,7 @@ Public Class Form91
         End If
         han = False
         '成績計算
-        Label10.Text = ((Integer.Parse((Label8.Text)) * 100) / Integer.Parse((Label6.Text))).ToString
+        Label10.Text = ((Integer.Parse(Label8.Text) * 100) / Integer.Parse(Label6.Text)).ToString
 
         Dim soto, yoko, maeato, maeato2 As Integer
         Dim maeg, atog As String

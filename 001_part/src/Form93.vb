@@ -164,7 +164,7 @@ Public Class Form93
             ggb.DrawImage(mgbb, itix, itiy)
         Else
             gb.DrawLine(rutopen, 0, 54, 27 * bsaisyo.Length + 35, 54)
-            siita = Math.Abs((usn.Length - ssn.Length)) * 27 / 2
+            siita = Math.Abs(usn.Length - ssn.Length) * 27 / 2
             If usn.Length > ssn.Length Then
                 gb.DrawString(usn, fnbig, Brushes.Black, 10, 3)
                 gb.DrawString(ssn, fnbig, Brushes.Black, 10 + siita, 50)
@@ -223,7 +223,7 @@ Public Class Form93
         ' Offset that centres the shorter side under the longer one, at 27 px per character.
         ' Assigning to Integer rounds half to even: one extra character gives 13.5, stored as 14,
         ' and three give 40.5, stored as 40.
-        siita = Math.Abs((usn.Length + musn.Length - ssn.Length - mssn.Length)) * 27 / 2
+        siita = Math.Abs(usn.Length + musn.Length - ssn.Length - mssn.Length) * 27 / 2
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
             If usn = "" Then
@@ -296,7 +296,7 @@ Public Class Form93
         Else
             Dim bsaisyo As String
             bsaisyo = usn + musn
-            syakei = Math.Abs((usn.Length + musn.Length + 1 - mssn.Length)) * 27 / 2 + 10
+            syakei = Math.Abs(usn.Length + musn.Length + 1 - mssn.Length) * 27 / 2 + 10
             gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
             gb.DrawString(musn, fnbig, Brushes.Black, 0, 0)
             gb.DrawString("√", fnbig, Brushes.Black, musn.Length * 27, 0)
@@ -338,7 +338,7 @@ Public Class Form93
         Else
             bsaisyo = mssn + "×" + ssn
         End If
-        syakei = Math.Abs((usn.Length + musn.Length + 1 - mssn.Length)) * 27 / 2
+        syakei = Math.Abs(usn.Length + musn.Length + 1 - mssn.Length) * 27 / 2
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         Dim kotausn As String = usn + "×" + ssn
         ' Compares the numerator's width, counting 38 px for the √ sign, with the denominator's,
@@ -402,7 +402,7 @@ Public Class Form93
         Else
             bsaisyo = ssn + mssn + "×√" + ssn
         End If
-        syakei = Math.Abs((usn.Length + musn.Length - ssn.Length - mssn.Length)) * 27 / 2
+        syakei = Math.Abs(usn.Length + musn.Length - ssn.Length - mssn.Length) * 27 / 2
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
             gb.DrawString(musn, fnbig, Brushes.Black, 0, 0)
@@ -539,7 +539,7 @@ Public Class Form93
         Else
             bsaisyo = ssn
         End If
-        siita = Math.Abs((usn.Length - ssn.Length)) * 27 / 2
+        siita = Math.Abs(usn.Length - ssn.Length) * 27 / 2
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If usn.Length > ssn.Length Then
             gb.DrawString("√", fnbig, Brushes.Black, 0, 0)
@@ -690,7 +690,7 @@ Public Class Form93
         g.DrawLine(rutopen, 38 + 20 + buhin, 5, 27 * sn.Length + 38 + 35 + buhin, 5)
         g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + buhin, 0)
         If sisu > 1 Then
-            g.DrawString(CStr(sisu), fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + buhin, 0)
+            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + buhin, 0)
             itox = 38 + 27 * sn.Length + 65 + buhin
         Else
             itox = 38 + 27 * sn.Length + 45 + buhin
@@ -725,7 +725,7 @@ Public Class Form93
             gb.DrawLine(rutopen, 35, 5, 27 * bsaisyo.Length + 20 + 38, 5)
             gb.DrawLine(rutopen, 40, 54, 27 * bsaisyo.Length + 20 + 35, 54)
 
-            syakei = Math.Abs((usn.Length - ssn.Length)) * 27 / 2
+            syakei = Math.Abs(usn.Length - ssn.Length) * 27 / 2
             If usn.Length > ssn.Length Then
                 gb.DrawString(usn, fnbig, Brushes.Black, 38, 3)
                 gb.DrawString(ssn, fnbig, Brushes.Black, 38 + syakei, 50)
@@ -778,7 +778,7 @@ Public Class Form93
             gb.DrawLine(rutopen, 53 + buhin, 5, 27 * bsaisyo.Length + 78 + buhin, 5)
             gb.DrawLine(rutopen, 60 + buhin, 54, 27 * bsaisyo.Length + 75 + buhin, 54)
 
-            syakei = Math.Abs((usn.Length - ssn.Length)) * 27 / 2
+            syakei = Math.Abs(usn.Length - ssn.Length) * 27 / 2
             If usn.Length > ssn.Length Then
                 gb.DrawString(usn, fnbig, Brushes.Black, 58 + buhin, 3)
                 gb.DrawString(ssn, fnbig, Brushes.Black, 58 + syakei + buhin, 50)
@@ -788,7 +788,7 @@ Public Class Form93
             End If
             ' An exponent adds about 7 px to the returned width, beyond the closing parenthesis.
             If sisu > 1 Then
-                gb.DrawString(CStr(sisu), fnsisu, Brushes.Black, 38 + 27 * bsaisyo.Length + 55 + buhin, 0)
+                gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * bsaisyo.Length + 55 + buhin, 0)
                 itox = 38 + 27 * bsaisyo.Length + 60 + buhin
             Else
                 itox = 38 + 27 * bsaisyo.Length + 53 + buhin
