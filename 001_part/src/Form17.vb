@@ -30,16 +30,16 @@ Public Class Form17
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
         Dim btmp As New Bitmap(450, 500)
-        Dim gaaoo As Graphics = Graphics.FromImage(btmp)
+        Dim gbtmp As Graphics = Graphics.FromImage(btmp)
 
-        gaaoo.FillRectangle(Brushes.White, 0, 0, PictureBox1.Width, PictureBox1.Height)
+        gbtmp.FillRectangle(Brushes.White, 0, 0, PictureBox1.Width, PictureBox1.Height)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ggb.DrawString("a＞0，b＞0とすると", fnbig, Brushes.Black, 0, 0)
         ' rutovas is squeezed to 350x200, which is 0.35 across and 0.5 down, so each 160-row band
         ' becomes 80 px tall. Each later band sits lower and paints white over the bottom of the
         ' band above, so the bands must be drawn top to bottom.
-        gaaoo.DrawImage(rutovas, 0, 0, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 0, 350, 200)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ' Example: shita1 = 75 + 10 = 85, "=" lands at 85 + 75 + 60 = 220, the fraction at 280 and
@@ -50,7 +50,7 @@ Public Class Form17
         ggb.DrawString("=", fnbig, Brushes.Black, shita1 + shita2 + 60, 25)
         Dim tobun As Integer = rutobun2(shita1 + shita2 + 120, 0, "a", "b")
         ggb.DrawString("だから", fnbig, Brushes.Black, shita1 + shita2 + tobun + 130, 25)
-        gaaoo.DrawImage(rutovas, 0, 40, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 40, 350, 200)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ' ima, 165 for one-letter parts, is the x of "=" in this and the next four bands, keeping
@@ -60,22 +60,22 @@ Public Class Form17
         Dim jyuno As Integer = rutobun2(ima + 50, 0, "a", "b")
         ggb.DrawString("×", fnbig, Brushes.Black, ima + jyuno + 60, 25)
         Dim barasu As Integer = rutobun2(ima + jyuno + 120, 0, "a", "b")
-        gaaoo.DrawImage(rutovas, 0, 100, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 100, 350, 200)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ggb.DrawString("=", fnbig, Brushes.Black, ima, 25)
         Dim kakko As Integer = rutobun22(ima + 30, 0, "a", "b", "a", "b")
-        gaaoo.DrawImage(rutovas, 0, 160, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 160, 350, 200)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ggb.DrawString("=", fnbig, Brushes.Black, ima, 25)
         rutobun2jijyo(ima + 30, 0, "a", "b")
-        gaaoo.DrawImage(rutovas, 0, 220, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 220, 350, 200)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ggb.DrawString("=", fnbig, Brushes.Black, ima, 25)
         tobun = bun(ima + 30 + 20, 0, "a", "b")
-        gaaoo.DrawImage(rutovas, 0, 270, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 270, 350, 200)
 
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
@@ -86,7 +86,7 @@ Public Class Form17
         ggb.DrawString("は，", fnbig, Brushes.Black, shita1 + 266 + 10, 25)
         kakko = bun(476, 0, "a", "b")
         ggb.DrawString("の正の方の平方根", fnbig, Brushes.Black, shita1 + 456 + 20, 25)
-        gaaoo.DrawImage(rutovas, 0, 320, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 320, 350, 200)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ggb.DrawString("一方，", fnbig, Brushes.Black, 0, 25)
@@ -94,7 +94,7 @@ Public Class Form17
         ggb.DrawString("も，", fnbig, Brushes.Black, shita1 + 152 + 30, 25)
         kakko = bun(shita1 + 228 + 40, 0, "a", "b")
         ggb.DrawString("の正の方の平方根", fnbig, Brushes.Black, shita1 + 304 + 40, 25)
-        gaaoo.DrawImage(rutovas, 0, 380, 350, 200)
+        gbtmp.DrawImage(rutovas, 0, 380, 350, 200)
 
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
         ggb.DrawString("よって，", fnbig, Brushes.Black, 0, 25)
@@ -105,8 +105,8 @@ Public Class Form17
         shita2 = ruto(shita1 + 60, 25, "b")
         ggb.DrawString("=", fnbig, Brushes.Black, shita1 + shita2 + 60, 25)
         tobun = rutobun(shita1 + shita2 + 120, 0, "a", "b")
-        gaaoo.DrawImage(rutovas, 0, 440, 350, 200)
-        gaaoo.Dispose()
+        gbtmp.DrawImage(rutovas, 0, 440, 350, 200)
+        gbtmp.Dispose()
         If PictureBox1.Image IsNot Nothing Then PictureBox1.Image.Dispose()
         PictureBox1.Image = btmp
 
@@ -120,20 +120,19 @@ Public Class Form17
         Dim nagasa As Integer
         Dim kokousa As Integer
 
-        Dim zenbulongesd As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            zenbulongesd = usn
+            nagatan = usn
         Else
-            zenbulongesd = ssn
+            nagatan = ssn
         End If
 
         ' Returns 0 only when both parts are empty; one empty part still draws.
         If ssn = "" And usn = "" Then Return 0
 
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
-        gb.DrawLine(rutopen, 0, 54, 27 * zenbulongesd.Length + 35, 54)
+        gb.DrawLine(rutopen, 0, 54, 27 * nagatan.Length + 35, 54)
 
-        'ファンクション
         kokousa = Math.Abs(usn.Length - ssn.Length) * 27 / 2
 
 
@@ -146,7 +145,7 @@ Public Class Form17
         End If
         ggb.DrawImage(mgbb, itix, itiy)
 
-        nagasa = 38 + 27 * zenbulongesd.Length + 15
+        nagasa = 38 + 27 * nagatan.Length + 15
 
         Return nagasa
 
@@ -159,11 +158,11 @@ Public Class Form17
         Dim nagasa As Integer
         Dim kokousa As Integer
 
-        Dim zenbulongesd As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            zenbulongesd = usn
+            nagatan = usn
         Else
-            zenbulongesd = ssn
+            nagatan = ssn
         End If
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
 
@@ -177,12 +176,11 @@ Public Class Form17
         ' Stretching the 80-row strip to 160 rows doubles the √ in height so it spans both levels.
         gb.DrawImage(mgaa, 0, 0, 1000, 160)
 
-        'ファンクション
         gb.FillRectangle(Brushes.White, 38, 0, 45, 20)
 
         ' Drawn after the blanking of x 38 to 83 so the overline stays whole.
-        gb.DrawLine(rutopen, 35, 5, 27 * zenbulongesd.Length + 20 + 38, 5)
-        gb.DrawLine(rutopen, 40, 54, 27 * zenbulongesd.Length + 20 + 35, 54)
+        gb.DrawLine(rutopen, 35, 5, 27 * nagatan.Length + 20 + 38, 5)
+        gb.DrawLine(rutopen, 40, 54, 27 * nagatan.Length + 20 + 35, 54)
 
         ' Half the length difference times 27 centres the shorter part. Lengths 1 and 2 give 13.5,
         ' stored as 14 because VB rounds halves to even.
@@ -198,7 +196,7 @@ Public Class Form17
         End If
         ggb.DrawImage(mgbb, itix, itiy)
 
-        nagasa = 38 + 27 * zenbulongesd.Length + 15
+        nagasa = 38 + 27 * nagatan.Length + 15
 
         Return nagasa
 
@@ -218,12 +216,12 @@ Public Class Form17
 
         Dim kokousa As Integer
 
-        Dim zenbulongesd As String
+        Dim nagatan As String
 
         If usn.Length > ssn.Length Then
-            zenbulongesd = usn
+            nagatan = usn
         Else
-            zenbulongesd = ssn
+            nagatan = ssn
         End If
 
 
@@ -255,13 +253,12 @@ Public Class Form17
             gb.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 60 + 38, 56)
 
         End If
-        gb.DrawLine(rutopen, 5, 53, 27 * zenbulongesd.Length + 20 + 38 + 10 + 40, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 38 + 10 + 40, 53)
 
-        'ファンクション
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        nagasa = 38 + 27 * zenbulongesd.Length + 20
+        nagasa = 38 + 27 * nagatan.Length + 20
 
 
         Return nagasa
@@ -272,7 +269,7 @@ Public Class Form17
     ''' </summary>
     Function rutobun22(itix As Integer, itiy As Integer, usn As String, ssn As String, usn2 As String, ssn2 As String) As Integer
 
-        Dim zenbulongesd As String
+        Dim nagatan As String
         Dim nagasa As Integer
 
 
@@ -283,13 +280,12 @@ Public Class Form17
         End If
 
         If usn.Length + usn2.Length > ssn.Length + ssn2.Length Then
-            zenbulongesd = usn + usn2
+            nagatan = usn + usn2
         Else
-            zenbulongesd = ssn + ssn2
+            nagatan = ssn + ssn2
         End If
 
 
-        'ファンクション
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
 
         kokousa = Math.Abs(usn.Length + usn2.Length - ssn.Length - ssn2.Length) * 27 / 2
@@ -330,13 +326,13 @@ Public Class Form17
             gb.DrawString(ssn2, fnbig, Brushes.Black, 27 * ssn.Length + 114 + 20, 56)
             gb.DrawLine(rutopen, 27 * ssn.Length + 114 + 20, 60, 27 * ssn2.Length + 27 * ssn.Length + 152, 60)
         End If
-        gb.DrawLine(rutopen, 5, 53, 27 * zenbulongesd.Length + 20 + 114 + 20, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 114 + 20, 53)
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        ' Example with "a", "b", "a", "b": zenbulongesd is "bb", giving 38 + 54 + 20 + 114 + 20 =
+        ' Example with "a", "b", "a", "b": nagatan is "bb", giving 38 + 54 + 20 + 114 + 20 =
         ' 246.
-        nagasa = 38 + 27 * zenbulongesd.Length + 20 + 114 + 20
+        nagasa = 38 + 27 * nagatan.Length + 20 + 114 + 20
 
 
         Return nagasa
@@ -350,30 +346,29 @@ Public Class Form17
         Dim nagasa As Integer
         Dim kokousa As Integer
 
-        Dim zenbulongesd As String
+        Dim nagatan As String
 
-        Dim sausa As Integer
+        Dim kakko As Integer
 
         ' Shifts the fraction 25 px right to leave room for the opening bracket.
-        sausa = 25
+        kakko = 25
 
         If usn = "" Or ssn = "" Then
             Return 0
         End If
 
         If usn.Length > ssn.Length Then
-            zenbulongesd = usn
+            nagatan = usn
         Else
-            zenbulongesd = ssn
+            nagatan = ssn
         End If
 
 
-        'ファンクション
         kokousa = Math.Abs(usn.Length - ssn.Length) * 27 / 2
 
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         kokousa = Math.Abs(usn.Length - ssn.Length) * 27 / 2
-        nagasa = zenbulongesd.Length * 27 + 38 + 50
+        nagasa = nagatan.Length * 27 + 38 + 50
 
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         g.FillRectangle(Brushes.White, 0, 0, 350, 160)
@@ -387,31 +382,31 @@ Public Class Form17
 
 
         If usn.Length > ssn.Length Then
-            gb.DrawString("√", fnbig, Brushes.Black, 0 + sausa, 0)
-            gb.DrawString(usn, fnbig, Brushes.Black, 38 + sausa, 1)
-            gb.DrawLine(rutopen, 38 + sausa, 5, 27 * usn.Length + 20 + 38 + sausa, 5)
+            gb.DrawString("√", fnbig, Brushes.Black, 0 + kakko, 0)
+            gb.DrawString(usn, fnbig, Brushes.Black, 38 + kakko, 1)
+            gb.DrawLine(rutopen, 38 + kakko, 5, 27 * usn.Length + 20 + 38 + kakko, 5)
 
-            gb.DrawString("√", fnbig, Brushes.Black, kokousa + sausa, 55)
-            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + kokousa + sausa, 56)
-            gb.DrawLine(rutopen, 38 + kokousa + sausa, 60, 27 * ssn.Length + 20 + 38 + kokousa + sausa, 60)
+            gb.DrawString("√", fnbig, Brushes.Black, kokousa + kakko, 55)
+            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + kokousa + kakko, 56)
+            gb.DrawLine(rutopen, 38 + kokousa + kakko, 60, 27 * ssn.Length + 20 + 38 + kokousa + kakko, 60)
 
         Else
-            gb.DrawString("√", fnbig, Brushes.Black, kokousa + sausa, 0)
-            gb.DrawString(usn, fnbig, Brushes.Black, 38 + kokousa + sausa, 1)
-            gb.DrawLine(rutopen, 38 + kokousa + sausa, 5, 27 * usn.Length + 20 + 38 + kokousa + sausa, 5)
+            gb.DrawString("√", fnbig, Brushes.Black, kokousa + kakko, 0)
+            gb.DrawString(usn, fnbig, Brushes.Black, 38 + kokousa + kakko, 1)
+            gb.DrawLine(rutopen, 38 + kokousa + kakko, 5, 27 * usn.Length + 20 + 38 + kokousa + kakko, 5)
 
-            gb.DrawString("√", fnbig, Brushes.Black, 0 + sausa, 55)
-            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + sausa, 56)
-            gb.DrawLine(rutopen, 38 + sausa, 60, 27 * ssn.Length + 20 + 38 + sausa, 60)
+            gb.DrawString("√", fnbig, Brushes.Black, 0 + kakko, 55)
+            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + kakko, 56)
+            gb.DrawLine(rutopen, 38 + kakko, 60, 27 * ssn.Length + 20 + 38 + kakko, 60)
 
         End If
         gb.DrawString("2", fnsisu, Brushes.Black, nagasa + 25, 0)
 
-        gb.DrawLine(rutopen, 5 + sausa, 53, 27 * zenbulongesd.Length + 20 + 38 + 10 + sausa, 53)
+        gb.DrawLine(rutopen, 5 + kakko, 53, 27 * nagatan.Length + 20 + 38 + 10 + kakko, 53)
 
         ggb.DrawImage(mgbb, itix, itiy)
         ' Example: one-letter parts give 38 + 27 + 50 + 25 + 25 = 165.
-        nagasa = 38 + 27 * zenbulongesd.Length + 50 + sausa + 25
+        nagasa = 38 + 27 * nagatan.Length + 50 + kakko + 25
 
 
         Return nagasa
@@ -425,7 +420,7 @@ Public Class Form17
         Dim nagasa As Integer
         Dim kokousa As Integer
 
-        Dim zenbulongesd As String
+        Dim nagatan As String
         ' Either part empty returns 0 with nothing drawn, unlike bun, rutobun and rutobunkakko,
         ' which need both empty.
         If usn = "" Or ssn = "" Then
@@ -433,13 +428,12 @@ Public Class Form17
         End If
 
         If usn.Length > ssn.Length Then
-            zenbulongesd = usn
+            nagatan = usn
         Else
-            zenbulongesd = ssn
+            nagatan = ssn
         End If
 
 
-        'ファンクション
         kokousa = Math.Abs(usn.Length - ssn.Length) * 27 / 2
 
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
@@ -464,11 +458,11 @@ Public Class Form17
             gb.DrawString(ssn, fnbig, Brushes.Black, 38, 56)
             gb.DrawLine(rutopen, 38, 60, 27 * ssn.Length + 20 + 38, 60)
         End If
-        gb.DrawLine(rutopen, 5, 53, 27 * zenbulongesd.Length + 20 + 38 + 10, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 38 + 10, 53)
         ggb.DrawImage(mgbb, itix, itiy)
 
         ' Example: one-letter parts give 38 + 27 + 20 = 85.
-        nagasa = 38 + 27 * zenbulongesd.Length + 20
+        nagasa = 38 + 27 * nagatan.Length + 20
 
         Return nagasa
 
@@ -481,14 +475,14 @@ Public Class Form17
         Dim nagasa As Integer
         Dim kokousa As Integer
 
-        Dim zenbulongesd As String
+        Dim nagatan As String
 
         Dim kakko As Integer
 
         If usn.Length > ssn.Length Then
-            zenbulongesd = usn
+            nagatan = usn
         Else
-            zenbulongesd = ssn
+            nagatan = ssn
         End If
         If ssn = "" And usn = "" Then Return 0
 
@@ -507,18 +501,17 @@ Public Class Form17
             kakko = -2
 
         End If
-        nagasa = 38 + 27 * zenbulongesd.Length + 17 + 20 + kakko
+        nagasa = 38 + 27 * nagatan.Length + 17 + 20 + kakko
         g.DrawString(")", fnbig, Brushes.Black, nagasa, 0)
 
         gb.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         gb.DrawImage(mgaa, 0, 0, 1000, 160)
 
-        'ファンクション
         If fugoa = -1 Then
             gb.DrawString("-", fnbig, Brushes.Black, 20, 25)
         End If
-        gb.DrawLine(rutopen, 53 + kakko, 5, 27 * zenbulongesd.Length + 78 + kakko, 5)
-        gb.DrawLine(rutopen, 60 + kakko, 54, 27 * zenbulongesd.Length + 75 + kakko, 54)
+        gb.DrawLine(rutopen, 53 + kakko, 5, 27 * nagatan.Length + 78 + kakko, 5)
+        gb.DrawLine(rutopen, 60 + kakko, 54, 27 * nagatan.Length + 75 + kakko, 54)
 
         kokousa = Math.Abs(usn.Length - ssn.Length) * 27 / 2
         If usn.Length > ssn.Length Then
@@ -531,10 +524,10 @@ Public Class Form17
 
         ' The exponent is printed only when sisu is above 1, which adds 7 px to the width.
         If sisu > 1 Then
-            gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * zenbulongesd.Length + 55 + kakko, 0)
-            nagasa = 38 + 27 * zenbulongesd.Length + 60 + kakko
+            gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * nagatan.Length + 55 + kakko, 0)
+            nagasa = 38 + 27 * nagatan.Length + 60 + kakko
         Else
-            nagasa = 38 + 27 * zenbulongesd.Length + 53 + kakko
+            nagasa = 38 + 27 * nagatan.Length + 53 + kakko
         End If
 
         ggb.DrawImage(mgbb, itix, itiy)
@@ -615,19 +608,19 @@ Public Class Form17
         g.DrawString(sn2, fnbig, Brushes.Black, nagasa + 90, 0)
 
         nagasa = nagasa + 72
-        Dim okurau = 27 * sn2.Length + nagasa
-        g.DrawLine(rutopen, nagasa + 16, 5, okurau + 38, 5)
-        g.DrawString(")", fnbig, Brushes.Black, okurau + 35, 0)
+        Dim okuri = 27 * sn2.Length + nagasa
+        g.DrawLine(rutopen, nagasa + 16, 5, okuri + 38, 5)
+        g.DrawString(")", fnbig, Brushes.Black, okuri + 35, 0)
         If sisu < 2 Then
-            okurau = okurau + 65
+            okuri = okuri + 65
         Else
-            g.DrawString("2", fnsisu, Brushes.Black, okurau + 60, 0)
-            okurau = okurau + 85
+            g.DrawString("2", fnsisu, Brushes.Black, okuri + 60, 0)
+            okuri = okuri + 85
         End If
         ggb.DrawImage(mgaa, itix, itiy)
 
         ' Example for one-letter parts: 251 without exponent, 271 with.
-        Return okurau
+        Return okuri
 
     End Function
     ''' <summary>
@@ -636,36 +629,36 @@ Public Class Form17
     Function rutokakko(itix As Integer, itiy As Integer, fugoa As Integer, sn As String, sisu As Integer) As Integer
 
 
-        Dim okurau As Integer
+        Dim okuri As Integer
 
         If sn = "" Then
             Return 0
         End If
         g.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-        Dim goen As Integer
+        Dim left As Integer
         If fugoa = -1 Then
             g.DrawString("(-√", fnbig, Brushes.Black, 0, 0)
-            goen = 30
+            left = 30
         Else
             g.DrawString("(√", fnbig, Brushes.Black, 0, 0)
-            goen = 0
+            left = 0
         End If
 
-        g.DrawString(sn, fnbig, Brushes.Black, 53 + goen, 0)
-        g.DrawLine(rutopen, 58 + goen, 5, 27 * sn.Length + 73 + goen, 5)
+        g.DrawString(sn, fnbig, Brushes.Black, 53 + left, 0)
+        g.DrawLine(rutopen, 58 + left, 5, 27 * sn.Length + 73 + left, 5)
 
-        g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + goen, 0)
+        g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + left, 0)
 
         If sisu > 1 Then
-            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + goen, 0)
+            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + left, 0)
             ' Example for one letter: 38 + 27 + 45 = 110 without exponent, 130 with.
-            okurau = 38 + 27 * sn.Length + 65 + goen
+            okuri = 38 + 27 * sn.Length + 65 + left
         Else
-            okurau = 38 + 27 * sn.Length + 45 + goen
+            okuri = 38 + 27 * sn.Length + 45 + left
         End If
         ggb.DrawImage(mgaa, itix, itiy)
 
-        Return okurau
+        Return okuri
 
     End Function
     ''' <summary>
@@ -673,41 +666,41 @@ Public Class Form17
     ''' </summary>
     Function rutosoto(itix As Integer, itiy As Integer, nsn As String, ssn As String, sisu As Integer) As Integer
 
-        Dim okurau As Integer
+        Dim okuri As Integer
 
         If ssn = "" Then
             Return 0
         End If
 
-        Dim zusane As Integer
+        Dim sisuup As Integer
 
         g.FillRectangle(Brushes.White, 0, 0, 350, 80)
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(ssn, fnbig, Brushes.Black, 38, 0)
         If sisu > 1 Then
-            zusane = 22
+            sisuup = 22
             g.DrawString("2", fnsisu, Brushes.Black, 27 * ssn.Length + 38 + 7, 6)
         Else
-            zusane = 0
+            sisuup = 0
         End If
 
-        Dim nson As String
-        ' An empty nsn sets zusane to -10 even when sisu > 1, shortening the overline and width.
+        Dim nsnzi As String
+        ' An empty nsn sets sisuup to -10 even when sisu > 1, shortening the overline and width.
         If nsn = "" Then
-            nson = ""
-            zusane = -10
+            nsnzi = ""
+            sisuup = -10
         Else
-            nson = "×" + nsn
+            nsnzi = "×" + nsn
         End If
-        g.DrawString(nson, fnbig, Brushes.Black, 27 * ssn.Length + 38 + zusane, 0)
+        g.DrawString(nsnzi, fnbig, Brushes.Black, 27 * ssn.Length + 38 + sisuup, 0)
 
-        g.DrawLine(rutopen, 38, 5, 27 * nson.Length + 82 + zusane + 27 * ssn.Length, 5)
+        g.DrawLine(rutopen, 38, 5, 27 * nsnzi.Length + 82 + sisuup + 27 * ssn.Length, 5)
         ggb.DrawImage(mgaa, itix, itiy)
 
         ' Example: ssn "a", nsn "b", sisu 2 give 38 + 54 + 34 + 22 + 27 = 175.
-        okurau = 38 + 27 * nson.Length + 34 + zusane + 27 * ssn.Length
+        okuri = 38 + 27 * nsnzi.Length + 34 + sisuup + 27 * ssn.Length
 
-        Return okurau
+        Return okuri
 
     End Function
 
