@@ -176,7 +176,7 @@ Public Class Form11
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        Dim lft, minx, muki, t, neko, hyousuu As Integer  '算数算出用
+        Dim lft, minx, sosuban2, t, sosuban1, hyousuu As Integer  '算数算出用
 
 
         ' A problem whose solution was shown without grading never ran reportmondai, so its record
@@ -241,7 +241,7 @@ Public Class Form11
         PictureBox1.BringToFront()
         ggb.FillRectangle(Brushes.White, 0, 0, 594, 130)
 
-        Dim tori, wj As Integer
+        Dim sosuban3, wj As Integer
         ' Of the 15 values, pattern 1 takes 8, patterns 2/3 take 2, patterns 4 to 6 take 4 and
         ' pattern 7 takes 1.
         wj = rnd2.Next(0, 15)
@@ -249,24 +249,24 @@ Public Class Form11
         Select Case wj
             Case 0 To 7  'ルート×ルート
                 monpattern = 1  '問題パターン
-                neko = sosuform(98)
+                sosuban1 = sosuform(98)
                 ' Redraws once if the index repeats the previous problem's. A repeat can still
                 ' happen.
-                If zenkai = neko Then
-                    neko = sosuform(98)
+                If zenkai = sosuban1 Then
+                    sosuban1 = sosuform(98)
                 End If
                 ' Indices 2 to 6 only, so the second factor is at most 11 (13 after the bump
                 ' below).
-                muki = sosuform(43)
+                sosuban2 = sosuform(43)
 
                 ' Different indices give two different primes, so the product has no square factor
                 ' and is already in lowest root form, e.g. √3×√5 = √15.
-                If neko = muki Then
-                    muki += 1
+                If sosuban1 = sosuban2 Then
+                    sosuban2 += 1
                 End If
 
-                fa1 = sosu(neko)
-                ba1 = sosu(muki)
+                fa1 = sosu(sosuban1)
+                ba1 = sosu(sosuban2)
 
                 f1 = fa1.ToString
                 b1 = ba1.ToString
@@ -281,7 +281,7 @@ Public Class Form11
                 ' The typed answer must match this text exactly, including the √ entered with R or
                 ' the √ button.
                 kota1st = "√" + kota1.ToString
-                zenkai = neko
+                zenkai = sosuban1
 
 
             Case 8 To 9  '√＝
@@ -378,31 +378,31 @@ Public Class Form11
             Case Is = 14  'ルート×ルート×ルート
 
                 monpattern = 7  '問題パターン
-                neko = sosuform(43)
-                muki = sosuform(43)
+                sosuban1 = sosuform(43)
+                sosuban2 = sosuform(43)
                 ' All three come from indices 2 to 6. The bumps below can push an index to 7 or 8, or
-                ' muki down to 1, whose sosu is 0.
-                tori = sosuform(43)  '重複チェック
+                ' sosuban2 down to 1, whose sosu is 0.
+                sosuban3 = sosuform(43)  '重複チェック
                 lft = 0
 
-                If neko = muki Then  '重複を防ぐ
-                    muki += 1
+                If sosuban1 = sosuban2 Then  '重複を防ぐ
+                    sosuban2 += 1
                 End If
 
-                If neko = tori Then  '重複を防ぐ
-                    tori += 2
+                If sosuban1 = sosuban3 Then  '重複を防ぐ
+                    sosuban3 += 2
                 End If
 
-                If tori = muki Then  '重複を防ぐ
-                    muki -= 1
-                    If muki = neko Then
-                        muki += 2
+                If sosuban3 = sosuban2 Then  '重複を防ぐ
+                    sosuban2 -= 1
+                    If sosuban2 = sosuban1 Then
+                        sosuban2 += 2
                     End If
                 End If
 
-                fa1 = sosu(neko)
-                ba1 = sosu(muki)
-                fa2 = sosu(tori)
+                fa1 = sosu(sosuban1)
+                ba1 = sosu(sosuban2)
+                fa2 = sosu(sosuban3)
 
                 f1 = fa1.ToString
                 b1 = ba1.ToString
@@ -428,10 +428,10 @@ Public Class Form11
         kota2 = 1
         kotafu = 1
 
-        ' These hidden boxes receive sosu indices, not primes. neko and muki stay 0 for patterns 2
-        ' to 6.
-        TextBox1.Text = neko
-        TextBox2.Text = muki
+        ' These hidden boxes receive sosu indices, not primes. sosuban1 and sosuban2 stay 0 for
+        ' patterns 2 to 6.
+        TextBox1.Text = sosuban1
+        TextBox2.Text = sosuban2
         ' Marks a live problem. kurikaito grades only when uekai is 3, and Load sets it to 2.
         uekai = 3
         fukai = 1
@@ -618,7 +618,6 @@ Public Class Form11
         Button1.Show()
         Dim p As New Bitmap(PictureBox1.Image)
         Dim g As Graphics = Graphics.FromImage(p)
-        Dim pj5 As New Pen(Color.Black, 5)
 
         If uekai = 3 Then
 
@@ -628,7 +627,6 @@ Public Class Form11
                 Button2.Show()
                 g.Dispose()
                 p.Dispose()
-                pj5.Dispose()
                 Exit Sub
             End If
             han = False
@@ -682,7 +680,6 @@ Public Class Form11
         End If
 
         g.Dispose()
-        pj5.Dispose()
         PictureBox1.Image = p
         PictureBox1.BringToFront()
         kaitohan = True
@@ -816,25 +813,25 @@ Public Class Form11
         End If
 
         Dim bun As Integer
-        Dim q64 As String
+        Dim sn2 As String
         Dim minuichi As Object
 
         If fugo = -1 Then
-            q64 = "(-" & sn & ")"
+            sn2 = "(-" & sn & ")"
             minuichi = -4
         Else
-            q64 = sn
+            sn2 = sn
             minuichi = 14
         End If
         g.FillRectangle(Brushes.White, 0, 0, 350, 80)
 
         g.DrawString("√", fnbig, Brushes.Black, 0, 0)
-        g.DrawString(q64, fnbig, Brushes.Black, 38, 0)
+        g.DrawString(sn2, fnbig, Brushes.Black, 38, 0)
 
-        g.DrawString("2", fnsisu, Brushes.Black, 27 * q64.Length + 38 - 8 + minuichi, 6)
-        g.DrawLine(rutopen, 38, 5, 27 * q64.Length + 20 + 38 + minuichi, 5)
+        g.DrawString("2", fnsisu, Brushes.Black, 27 * sn2.Length + 38 - 8 + minuichi, 6)
+        g.DrawLine(rutopen, 38, 5, 27 * sn2.Length + 20 + 38 + minuichi, 5)
         ggb.DrawImage(mgaa, itix, itiy)
-        bun = 38 + 27 * q64.Length + 11 + minuichi
+        bun = 38 + 27 * sn2.Length + 11 + minuichi
         rutonaka2 = bun
     End Function
 

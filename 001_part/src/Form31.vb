@@ -373,7 +373,6 @@ Public Class Form31
         Dim mg As New Bitmap(PictureBox1.Image)
         g = Graphics.FromImage(mg)
 
-        Dim guopen As New Pen(Color.Black, 5)
 
         If uekai = 3 Then
             ' An empty entry leaves the question open. Button2 comes back and nothing is counted
@@ -383,7 +382,6 @@ Public Class Form31
                 Button2.Show()
                 g.Dispose()
                 mg.Dispose()
-                guopen.Dispose()
                 Exit Sub
             End If
             han = False
@@ -430,7 +428,6 @@ Public Class Form31
         End If
 
         g.Dispose()
-        guopen.Dispose()
         PictureBox1.Image = mg
         PictureBox1.BringToFront()
 

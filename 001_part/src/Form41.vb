@@ -454,7 +454,6 @@ Public Class Form41
 
         Dim tango1 As New Bitmap(PictureBox1.Image)
         Dim g As Graphics = Graphics.FromImage(tango1)
-        Dim kpen As New Pen(Color.Black, 5)
 
         ' uekai is set to 3 when a problem is made. An empty answer restores the buttons and
         ' leaves without scoring or recording.
@@ -464,7 +463,6 @@ Public Class Form41
                 Button2.Show()
                 g.Dispose()
                 tango1.Dispose()
-                kpen.Dispose()
                 Exit Sub
             End If
             han = False
@@ -517,7 +515,6 @@ Public Class Form41
         End If
 
         g.Dispose()
-        kpen.Dispose()
         PictureBox1.Image = tango1
         PictureBox1.BringToFront()
 

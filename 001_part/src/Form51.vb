@@ -371,7 +371,6 @@ Public Class Form51
         ' The typed answer is drawn on a copy, so rutovas keeps only the problem.
         Dim picbmp As Bitmap = New Bitmap(PictureBox1.Image)
         Dim gpic As Graphics = Graphics.FromImage(picbmp)
-        Dim rutowen As Pen = New Pen(Color.Black, 5)
 
         If uekai = 3 Then
             ' An empty answer restores the buttons and leaves without counting or recording.
@@ -380,7 +379,6 @@ Public Class Form51
                 Button2.Show()
                 gpic.Dispose()
                 picbmp.Dispose()
-                rutowen.Dispose()
                 Exit Sub
             End If
             han = False
@@ -426,7 +424,6 @@ Public Class Form51
 
         End If
         gpic.Dispose()
-        rutowen.Dispose()
         ' This must be assigned before reportmondai, which records whatever PictureBox1 shows.
         PictureBox1.Image = picbmp
         PictureBox1.BringToFront()

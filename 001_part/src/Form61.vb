@@ -581,7 +581,6 @@ Public Class Form61
         ' problem.
         Dim mon4 As New Bitmap(PictureBox1.Image)
         Dim mong4 As Graphics = Graphics.FromImage(mon4)
-        Dim pen6 As New Pen(Color.Black, 5)
         ' uekai is 3 after every new problem, so the check runs whenever a problem exists.
         If uekai = 3 Then
 
@@ -591,7 +590,6 @@ Public Class Form61
                 Button2.Show()
                 mong4.Dispose()
                 mon4.Dispose()
-                pen6.Dispose()
                 Exit Sub
 
             ElseIf kota1st = TextBox5.Text Then
@@ -646,7 +644,6 @@ Public Class Form61
             End If
         End If
         mong4.Dispose()
-        pen6.Dispose()
         PictureBox1.Image = mon4
         PictureBox1.BringToFront()
 

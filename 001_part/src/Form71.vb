@@ -442,7 +442,6 @@ Public Class Form71
         Button1.Show()
         Dim kmanswer As New Bitmap(PictureBox1.Image)
         Dim gg As Graphics = Graphics.FromImage(kmanswer)
-        Dim pen As New Pen(Color.Black, 5)
         Dim xxp As Integer
         Dim dcol As Integer
         If uekai = 3 Then
@@ -451,7 +450,6 @@ Public Class Form71
                 Button2.Show()
                 gg.Dispose()
                 kmanswer.Dispose()
-                pen.Dispose()
                 Exit Sub
             End If
             ' This is a plain string comparison. The answer must be fully reduced, with no spaces,
@@ -477,7 +475,6 @@ Public Class Form71
                 Button2.Show()
                 gg.Dispose()
                 kmanswer.Dispose()
-                pen.Dispose()
                 Exit Sub
             End If
             ' A denominator of "1" is always refused here. A whole-number answer such as √6 only
@@ -554,7 +551,6 @@ Public Class Form71
             End If
         End If
         gg.Dispose()
-        pen.Dispose()
         PictureBox1.Image = kmanswer
         PictureBox1.BringToFront()
         kaitohan = True

@@ -491,7 +491,6 @@ Public Class Form81
         Button1.Show()
         Dim c As New Bitmap(PictureBox1.Image)
         gg = Graphics.FromImage(c)
-        Dim pp As New Pen(Color.Black, 5)
         If uekai = 3 Then
             ' An empty answer restores the buttons and leaves without scoring or drawing.
             If TextBox5.Text = "" Then
@@ -499,7 +498,6 @@ Public Class Form81
                 Button2.Show()
                 gg.Dispose()
                 c.Dispose()
-                pp.Dispose()
                 Exit Sub
             End If
             ' Whole-number mode compares kota1st with the single box, and holds only for an
@@ -526,7 +524,6 @@ Public Class Form81
                 Button2.Show()
                 gg.Dispose()
                 c.Dispose()
-                pp.Dispose()
                 Exit Sub
             End If
             ' A fraction whose denominator is typed as "1" is always marked wrong. Answers with
@@ -603,7 +600,6 @@ Public Class Form81
             End If
         End If
         gg.Dispose()
-        pp.Dispose()
         PictureBox1.Image = c
         PictureBox1.BringToFront()
         kaitohan = True

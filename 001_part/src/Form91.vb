@@ -555,7 +555,6 @@ Public Class Form91
         Dim g2 As Graphics = Graphics.FromImage(bmp2)
         ''ペンオブジェクトを作成する
         '色と幅を指定
-        Dim myPen_one As New Pen(Color.Black, 5)
         If uekai = 3 Then
             ''入力がない場合
             If TextBox5.Text = "" Then
@@ -565,7 +564,6 @@ Public Class Form91
                 Button2.Show()
                 g2.Dispose()
                 bmp2.Dispose()
-                myPen_one.Dispose()
                 Return
             End If
 
@@ -596,7 +594,6 @@ Public Class Form91
                 Button2.Show()
                 g2.Dispose()
                 bmp2.Dispose()
-                myPen_one.Dispose()
                 Return
             End If
 
@@ -685,7 +682,6 @@ Public Class Form91
 
 
         g2.Dispose()
-        myPen_one.Dispose()
         PictureBox1.Image = bmp2
         PictureBox1.BringToFront()
 
