@@ -787,19 +787,19 @@ Public Class Form11
     ''' for - ( ), 15 per half-width space and 40 per full-width space, plus 7. e.g. "2×3" → 98.
     ''' </summary>
     Function dotsu(ByVal sss As String) As Integer
-        Dim s1, s2, s3, s4, s5, s6 As Integer
-        s1 = countchar(sss, "×")
-        s2 = countchar(sss, "÷")
-        s3 = countchar(sss, "＋")
-        Dim syo1 As Integer = s1 + s2 + s3
-        s4 = countchar(sss, "-")
-        s5 = countchar(sss, "(")
-        s6 = countchar(sss, ")")
-        Dim syo2 As Integer = s4 + s5 + s6
-        Dim syo3 As Integer = countchar(sss, " ")
-        Dim syo4 As Integer = countchar(sss, "　")
-        Dim syo5 As Integer = (sss.Length - syo1 - syo2 - syo3 - syo4)
-        dotsu = syo5 * 30 + syo1 * 31 + syo2 * 18 + syo3 * 15 + syo4 * 40 + 7
+        Dim kakeru, waru, plus, minus, kakko1, kakko2 As Integer
+        kakeru = countchar(sss, "×")
+        waru = countchar(sss, "÷")
+        plus = countchar(sss, "＋")
+        Dim enzan As Integer = kakeru + waru + plus
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko2 = countchar(sss, ")")
+        Dim kigou As Integer = minus + kakko1 + kakko2
+        Dim hankaku As Integer = countchar(sss, " ")
+        Dim zenkaku As Integer = countchar(sss, "　")
+        Dim mozisu As Integer = (sss.Length - enzan - kigou - hankaku - zenkaku)
+        dotsu = mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
     End Function
 
     ''' <summary>

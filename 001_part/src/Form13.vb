@@ -226,22 +226,20 @@ Public Class Form13
         Dim kakeru As Integer = countchar(sss, "×")
         Dim waru As Integer = countchar(sss, "÷")
         Dim plus As Integer = countchar(sss, "＋")
-        Dim operator2 As Integer = kakeru + waru + plus
+        Dim enzan As Integer = kakeru + waru + plus
 
         Dim minus As Integer = countchar(sss, "-")
         Dim kakko1 As Integer = countchar(sss, "(")
         Dim kakko2 As Integer = countchar(sss, ")")
-        Dim operator3 As Integer = minus + kakko1 + kakko2
-        Dim space20 As Integer = countchar(sss, " ")
-        Dim spacer As Integer = space20
-        Dim space40 As Integer = countchar(sss, "　")
-        Dim spacen As Integer = space40
+        Dim kigou As Integer = minus + kakko1 + kakko2
+        Dim hankaku As Integer = countchar(sss, " ")
+        Dim zenkaku As Integer = countchar(sss, "　")
 
         ' Each class of character gets its own pixel estimate. Only the full-width "＋" counts as
         ' an operator, and an ASCII "+" counts as an ordinary character. For "(-3)" the result is
         ' 1*30+3*18+7=91.
-        Dim mozisu As Integer = sss.Length - operator2 - operator3 - spacer - spacen
-        dotsu = mozisu * 30 + operator2 * 31 + operator3 * 18 + spacer * 15 + spacen * 40 + 7
+        Dim mozisu As Integer = sss.Length - enzan - kigou - hankaku - zenkaku
+        dotsu = mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
         Return dotsu
     End Function
     Public Function rutonaka2(itix As Integer, itiy As Integer, fugo As Integer, sn As String) As Integer

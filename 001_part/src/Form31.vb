@@ -519,15 +519,15 @@ Public Class Form31
     End Function
 
     Function dotsu(ByVal sss As String) As Integer
-        Dim kaisu, kaisu1, kaisu2, kaisu3, kaisu4 As Integer
-        kaisu = countchar(sss, "×") + countchar(sss, "÷") + countchar(sss, "＋")
-        kaisu1 = countchar(sss, "-") + countchar(sss, "(") + countchar(sss, ")")
-        kaisu2 = countchar(sss, " ")
-        kaisu3 = countchar(sss, "　")
-        kaisu4 = sss.Length - kaisu - kaisu1 - kaisu2 - kaisu3
+        Dim enzan, kigou, hankaku, zenkaku, mozisu As Integer
+        enzan = countchar(sss, "×") + countchar(sss, "÷") + countchar(sss, "＋")
+        kigou = countchar(sss, "-") + countchar(sss, "(") + countchar(sss, ")")
+        hankaku = countchar(sss, " ")
+        zenkaku = countchar(sss, "　")
+        mozisu = sss.Length - enzan - kigou - hankaku - zenkaku
         ' This estimates the drawn width in pixels. Digits count 30, ×÷＋ count 31, -() count 18, a
         ' half-width space 15 and a full-width space 40, plus 7. Example: "2×3" gives 98.
-        dotsu = (kaisu4 * 30) + (kaisu * 31) + (kaisu1 * 18) + (kaisu2 * 15) + (kaisu3 * 40) + 7
+        dotsu = (mozisu * 30) + (enzan * 31) + (kigou * 18) + (hankaku * 15) + (zenkaku * 40) + 7
     End Function
 
     Function rutonaka2(ByVal itix As Integer, ByVal itiy As Integer, ByVal fugo As Integer, ByVal sn As String) As Integer

@@ -371,21 +371,19 @@ matitudaga:
     ''' 3*30+31+7 = 128.
     ''' </summary>
     Function dotsu(ByVal sss As String) As Integer
-        '戻り値を返したいだけ
-        Dim kakezan As Integer = countchar(sss, "×")
-        Dim waritashizan As Integer = countchar(sss, "÷")
-        Dim tashizan As Integer = countchar(sss, "＋")
-        Dim kazu As Integer = kakezan + waritashizan + tashizan
-        Dim hugo1 As Integer = countchar(sss, "-")
-        Dim kakkoo As Integer = countchar(sss, "(")
-        Dim kakkoz As Integer = countchar(sss, ")")
-        Dim kigoo As Integer = hugo1 + kakkoo + kakkoz
+        Dim kakeru As Integer = countchar(sss, "×")
+        Dim waru As Integer = countchar(sss, "÷")
+        Dim plus As Integer = countchar(sss, "＋")
+        Dim enzan As Integer = kakeru + waru + plus
+        Dim minus As Integer = countchar(sss, "-")
+        Dim kakko1 As Integer = countchar(sss, "(")
+        Dim kakko2 As Integer = countchar(sss, ")")
+        Dim kigou As Integer = minus + kakko1 + kakko2
 
-        Dim space1 As Integer = countchar(sss, "　")
-        Dim space2 As Integer = countchar(sss, " ")
-        Dim space As Integer = space1
-        Dim suzi As Integer = sss.Length - kazu - kigoo - space1 - space2
-        Return suzi * 30 + kazu * 31 + kigoo * 18 + space2 * 15 + space1 * 40 + 7
+        Dim zenkaku As Integer = countchar(sss, "　")
+        Dim hankaku As Integer = countchar(sss, " ")
+        Dim mozisu As Integer = sss.Length - enzan - kigou - zenkaku - hankaku
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
     End Function
 
     ''' <summary>

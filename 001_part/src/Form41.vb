@@ -643,22 +643,22 @@ Public Class Form41
 
         ' Estimates the drawn width of sss in pixels: 30 per ordinary character, 31 per ×, ÷ or ＋,
         ' 18 per -, ( or ), 15 per space and 40 per full-width space, plus 7. "2×3" gives 98.
-        Dim tango, kakeru, waru, pls, hugo, toug, tojg, spc, zspc, moji As Integer
+        Dim kigousu, kakeru, waru, plus, minus, kakko1, kakko2, hankaku, zenkaku, mozisu As Integer
 
         kakeru = countchar(sss, "×")
         waru = countchar(sss, "÷")
-        pls = countchar(sss, "＋")
-        tango = kakeru + waru + pls
-        hugo = countchar(sss, "-")
-        toug = countchar(sss, "(")
-        tojg = countchar(sss, ")")
-        tango = tango + hugo + toug + tojg
-        spc = countchar(sss, " ")
-        tango = tango + spc
-        zspc = countchar(sss, "　")
-        tango = tango + zspc
-        moji = sss.Length - tango
-        dotsu = moji * 30 + (kakeru + waru + pls) * 31 + (hugo + toug + tojg) * 18 + spc * 15 + zspc * 40 + 7
+        plus = countchar(sss, "＋")
+        kigousu = kakeru + waru + plus
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko2 = countchar(sss, ")")
+        kigousu = kigousu + minus + kakko1 + kakko2
+        hankaku = countchar(sss, " ")
+        kigousu = kigousu + hankaku
+        zenkaku = countchar(sss, "　")
+        kigousu = kigousu + zenkaku
+        mozisu = sss.Length - kigousu
+        dotsu = mozisu * 30 + (kakeru + waru + plus) * 31 + (minus + kakko1 + kakko2) * 18 + hankaku * 15 + zenkaku * 40 + 7
 
     End Function
 

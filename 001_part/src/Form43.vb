@@ -393,22 +393,20 @@ Public Class Form43
     ''' 98.
     ''' </summary>
     Function dotsu(sss As String) As Integer
-        Dim l1, l2, l3, l5, l6, l7 As Integer
-        l1 = countchar(sss, "×")
-        l2 = countchar(sss, "÷")
-        l3 = countchar(sss, "＋")
-        Dim l4 As Integer = l1 + l2 + l3
-        l5 = countchar(sss, "-")
-        l6 = countchar(sss, "(")
-        l7 = countchar(sss, ")")
-        Dim l8All As Integer = l5 + l6 + l7
-        Dim l9, l10 As Integer
-        l9 = countchar(sss, " ")
-        Dim l11 As Integer = l9
-        l10 = countchar(sss, "　")
-        Dim l12 As Integer = l10
-        Dim l14 As Integer = sss.Length - l4 - l8All - l11 - l12
-        dotsu = l14 * 30 + l4 * 31 + l8All * 18 + l11 * 15 + l12 * 40 + 7
+        Dim kakeru, waru, plus, minus, kakko1, kakko2 As Integer
+        kakeru = countchar(sss, "×")
+        waru = countchar(sss, "÷")
+        plus = countchar(sss, "＋")
+        Dim enzan As Integer = kakeru + waru + plus
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko2 = countchar(sss, ")")
+        Dim kigou As Integer = minus + kakko1 + kakko2
+        Dim hankaku, zenkaku As Integer
+        hankaku = countchar(sss, " ")
+        zenkaku = countchar(sss, "　")
+        Dim mozisu As Integer = sss.Length - enzan - kigou - hankaku - zenkaku
+        dotsu = mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
 
     End Function
     ''' <summary>

@@ -521,21 +521,21 @@ Public Class Form51
     ''' - ( ), 15 per half-width space and 40 per full-width space, plus 7. Example: "2×3" gives 98.
     ''' </summary>
     Public Function dotsu(ByVal sss As String) As Integer
-        Dim t1 As Integer, t2 As Integer, t3 As Integer, t4 As Integer, t5 As Integer, t6 As Integer, tinadotsu As Integer
+        Dim t1 As Integer, t2 As Integer, t3 As Integer, enzan As Integer, kigou As Integer, hankaku As Integer, tinadotsu As Integer
         t1 = countchar(sss, "×")
         t2 = countchar(sss, "÷")
         t3 = countchar(sss, "＋")
-        t4 = t1 + t2 + t3
+        enzan = t1 + t2 + t3
         t1 = countchar(sss, "-")
         t2 = countchar(sss, "(")
         t3 = countchar(sss, ")")
-        t5 = t1 + t2 + t3
+        kigou = t1 + t2 + t3
         t1 = countchar(sss, " ")
-        t6 = t1
+        hankaku = t1
         t2 = countchar(sss, "　")
-        Dim t7 As Integer = t2
-        t3 = sss.Length - t4 - t5 - t6 - t7
-        tinadotsu = t3 * 30 + t4 * 31 + t5 * 18 + t6 * 15 + t7 * 40 + 7
+        Dim zenkaku As Integer = t2
+        t3 = sss.Length - enzan - kigou - hankaku - zenkaku
+        tinadotsu = t3 * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
         Return tinadotsu
     End Function
 

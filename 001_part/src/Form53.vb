@@ -209,28 +209,23 @@ Public Class Form53
         ' Estimates drawn width in px: 30 per ordinary character, 31 per ×, ÷ or full-width ＋, 18
         ' per -, ( or ), 15 per half-width space, 40 per full-width space, plus 7. "-3×2" gives
         ' 2×30 + 31 + 18 + 7 = 116.
-        Dim akaku As Integer = countchar(sss, "×")
-        Dim warusa As Integer = countchar(sss, "÷")
-        Dim tasa As Integer = countchar(sss, "＋")
+        Dim kakeru As Integer = countchar(sss, "×")
+        Dim waru As Integer = countchar(sss, "÷")
+        Dim plus As Integer = countchar(sss, "＋")
 
-        Dim akakara As Integer = akaku + warusa + tasa
-        Dim bkaku As Integer = countchar(sss, "-")
-        Dim mkaku As Integer = countchar(sss, "(")
-        Dim me_kakko As Integer = countchar(sss, ")")
+        Dim enzan As Integer = kakeru + waru + plus
+        Dim minus As Integer = countchar(sss, "-")
+        Dim kakko1 As Integer = countchar(sss, "(")
+        Dim kakko2 As Integer = countchar(sss, ")")
 
-        Dim akuka As Integer = bkaku + mkaku + me_kakko
+        Dim kigou As Integer = minus + kakko1 + kakko2
 
-        Dim matu As Integer = countchar(sss, " ")
-        Dim matu2 As Integer = matu                         '割り算の小数点をなくしたため小細工した
-        Dim xhiku As Integer = countchar(sss, "　")
-        Dim xzurasu As Integer = xhiku
+        Dim hankaku As Integer = countchar(sss, " ")
+        Dim zenkaku As Integer = countchar(sss, "　")
 
-        Dim aruih As Integer = sss.Length - akakara - akuka - matu2 - xzurasu
+        Dim mozisu As Integer = sss.Length - enzan - kigou - hankaku - zenkaku
 
-        Dim return_answer As Integer = 0
-
-        return_answer = aruih * 30 + akakara * 31 + akuka * 18 + matu2 * 15 + xzurasu * 40 + 7    '7は整理番号
-        Return return_answer
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7    '7は整理番号
 
     End Function
 

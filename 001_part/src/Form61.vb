@@ -758,29 +758,23 @@ Public Class Form61
         ' Estimated pixel width of sss at 40 pt: 31 for ×, ÷ and full-width ＋, 18 for '-', '(' and
         ' ')', 15 for a half-width space, 40 for a full-width space, 30 for anything else, plus 7.
         ' "2×3" gives 2 × 30 + 31 + 7 = 98.
-        Dim ap As Integer
-        Dim c1, c2, c3, c4, c5, c6, c7 As Integer
-        c1 = countchar(sss, "×")
-        c2 = countchar(sss, "÷")
-        c3 = countchar(sss, "＋")
-        Dim c08 As Integer
-        c08 = c1 + c2 + c3
-        c4 = countchar(sss, "-")
-        c5 = countchar(sss, "(")
-        c6 = countchar(sss, ")")
-        Dim c09 As Integer
-        c09 = c4 + c5 + c6
-        c7 = countchar(sss, " ")
-        Dim c8 As Integer
-        c8 = c7
-        Dim c9 As Integer
-        c9 = countchar(sss, "　")
-        Dim c10 As Integer
-        c10 = c9
-        Dim c11 As Integer
-        c11 = sss.Length - c08 - c09 - c8 - c10
-        ap = c11 * 30 + c08 * 31 + c09 * 18 + c8 * 15 + c10 * 40 + 7
-        Return ap
+        Dim kakeru, waru, plus, minus, kakko1, kakko2, hankaku As Integer
+        kakeru = countchar(sss, "×")
+        waru = countchar(sss, "÷")
+        plus = countchar(sss, "＋")
+        Dim enzan As Integer
+        enzan = kakeru + waru + plus
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko2 = countchar(sss, ")")
+        Dim kigou As Integer
+        kigou = minus + kakko1 + kakko2
+        hankaku = countchar(sss, " ")
+        Dim zenkaku As Integer
+        zenkaku = countchar(sss, "　")
+        Dim mozisu As Integer
+        mozisu = sss.Length - enzan - kigou - hankaku - zenkaku
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
     End Function
     '数字が整数のもの…ルート外一個，ルート内一個
     Public Function rutonaka2(ByVal itix As Integer, ByVal itiy As Integer, ByVal fugo As Integer, ByVal sn As String) As Integer

@@ -101,25 +101,23 @@ Public Class Form63
     ''' gives 2*30 + 31 + 3*18 + 7 = 152.
     ''' </summary>
     Public Function dotsu(sss As String) As Integer
-        Dim tx, txx As Integer
-        Dim ti, tii As Integer
-        Dim rran As Integer
-        Dim tx1, tx3 As Integer
-        tx = countchar(sss, "×")
-        txx = countchar(sss, "÷")
-        tx1 = countchar(sss, "＋")
-        rran = tx + txx + tx1
-        ti = countchar(sss, "-")
-        tii = countchar(sss, "(")
-        tx3 = countchar(sss, ")")
-        Dim rakka As Integer = ti + tii + tx3
-        Dim tyou0, tho0 As Integer
-        tyou0 = countchar(sss, " ")
-        Dim tyou As Integer = tyou0
-        tho0 = countchar(sss, "　")
-        Dim tho As Integer = tho0
-        Dim tx5 As Integer = sss.Length - rran - rakka - tyou - tho
-        Return tx5 * 30 + rran * 31 + rakka * 18 + tyou * 15 + tho * 40 + 7
+        Dim kakeru, waru As Integer
+        Dim minus, kakko1 As Integer
+        Dim enzan As Integer
+        Dim plus, kakko2 As Integer
+        kakeru = countchar(sss, "×")
+        waru = countchar(sss, "÷")
+        plus = countchar(sss, "＋")
+        enzan = kakeru + waru + plus
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko2 = countchar(sss, ")")
+        Dim kigou As Integer = minus + kakko1 + kakko2
+        Dim hankaku, zenkaku As Integer
+        hankaku = countchar(sss, " ")
+        zenkaku = countchar(sss, "　")
+        Dim mozisu As Integer = sss.Length - enzan - kigou - hankaku - zenkaku
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
     End Function
     ''' <summary>
     ''' The return value is the x advance for the next piece. Example: sn "5" with fugo -1 gives

@@ -772,31 +772,28 @@ Public Class Form71
 
     '文字の長さ
     Function dotsu(sss As String) As Integer
-        Dim kome31, kome18, kome15, kome7 As Integer
-        Dim kome40 As Integer
+        Dim enzan, kigou, hankaku, mozisu As Integer
+        Dim zenkaku As Integer
         Dim ndotsu As Integer
-        Dim ckake, cwari, ctasu, chiku, cfuri, citei, csuji As Integer
-        Dim cfullspace As Integer
+        Dim kakeru, waru, plus, minus, kakko1, kakko2 As Integer
 
-        ckake = countchar(sss, "×")
-        cwari = countchar(sss, "÷")
-        ctasu = countchar(sss, "＋")
-        kome31 = ckake + cwari + ctasu
+        kakeru = countchar(sss, "×")
+        waru = countchar(sss, "÷")
+        plus = countchar(sss, "＋")
+        enzan = kakeru + waru + plus
 
-        chiku = countchar(sss, "-")
-        cfuri = countchar(sss, "(")
-        citei = countchar(sss, ")")
-        kome18 = chiku + cfuri + citei
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko2 = countchar(sss, ")")
+        kigou = minus + kakko1 + kakko2
 
-        csuji = countchar(sss, " ")
-        kome15 = csuji
+        hankaku = countchar(sss, " ")
 
-        cfullspace = countchar(sss, "　")
-        kome40 = cfullspace
+        zenkaku = countchar(sss, "　")
 
-        kome7 = sss.Length - kome31 - kome18 - kome15 - kome40
+        mozisu = sss.Length - enzan - kigou - hankaku - zenkaku
 
-        ndotsu = kome7 * 30 + (kome31 * 31) + (kome18 * 18) + (kome15 * 15) + (kome40 * 40)
+        ndotsu = mozisu * 30 + (enzan * 31) + (kigou * 18) + (hankaku * 15) + (zenkaku * 40)
         dotsu = ndotsu + 7
         Return dotsu
     End Function

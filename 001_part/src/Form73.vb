@@ -379,36 +379,30 @@ Public Class Form73
     ''' 3×18 + 7 = 152.
     ''' </summary>
     Function dotsu(sss As String) As Integer
-        Dim keykita As Integer
         Dim kakeru As Integer
         kakeru = countchar(sss, "×")
         Dim waru As Integer
         waru = countchar(sss, "÷")
         Dim plus As Integer
         plus = countchar(sss, "＋")
-        Dim kakuplus As Integer
-        kakuplus = kakeru + waru + plus
-        Dim mainus As Integer
-        mainus = countchar(sss, "-")
-        Dim kakkohira As Integer
-        kakkohira = countchar(sss, "(")
-        Dim kakkotoji As Integer
-        kakkotoji = countchar(sss, ")")
-        Dim kakukakko As Integer
-        kakukakko = mainus + kakkohira + kakkotoji
+        Dim enzan As Integer
+        enzan = kakeru + waru + plus
+        Dim minus As Integer
+        minus = countchar(sss, "-")
+        Dim kakko1 As Integer
+        kakko1 = countchar(sss, "(")
+        Dim kakko2 As Integer
+        kakko2 = countchar(sss, ")")
+        Dim kigou As Integer
+        kigou = minus + kakko1 + kakko2
         Dim hankaku As Integer
         hankaku = countchar(sss, " ")
-        Dim a As Integer
-        a = hankaku
         Dim zenkaku As Integer
         zenkaku = countchar(sss, "　")
-        Dim b As Integer
-        b = zenkaku
-        Dim fukaku As Integer
-        fukaku = sss.Length - kakuplus - kakukakko - a - b
+        Dim mozisu As Integer
+        mozisu = sss.Length - enzan - kigou - hankaku - zenkaku
 
-        keykita = fukaku * 30 + kakuplus * 31 + kakukakko * 18 + a * 15 + b * 40 + 7
-        Return keykita
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
 
 
     End Function

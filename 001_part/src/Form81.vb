@@ -845,24 +845,23 @@ Public Class Form81
     Function dotsu(ByVal sss As String) As Integer
         ' Estimates drawn width in pixels: 30 per digit, 31 per ×, ÷ or full-width ＋, 18 per - (
         ' ), 15 per half space, 40 per full space, plus 7. "2×3" gives 98.
-        Dim kake, wari, tasi, sukete, sisuu, soudot As Integer
+        Dim kake, wari, tasi, minus, mozisu As Integer
         '掛け算の数
         kake = countchar(sss, "×")
         '割り算の数
         wari = countchar(sss, "÷")
         '足し算の数
         tasi = countchar(sss, "＋")
-        Dim sumkt As Integer = kake + wari + tasi
+        Dim enzan As Integer = kake + wari + tasi
         '引き算の数
-        sukete = countchar(sss, "-")
-        Dim kako As Integer = countchar(sss, "(")
-        Dim tojko As Integer = countchar(sss, ")")
-        Dim sumsk As Integer = sukete + kako + tojko
-        Dim hansp As Integer = countchar(sss, " ")
-        Dim spu As Integer = countchar(sss, "　")
-        sisuu = sss.Length - sumkt - sumsk - hansp - spu
-        soudot = sisuu * 30 + sumkt * 31 + sumsk * 18 + hansp * 15 + spu * 40 + 7
-        Return soudot
+        minus = countchar(sss, "-")
+        Dim kakko1 As Integer = countchar(sss, "(")
+        Dim kakko2 As Integer = countchar(sss, ")")
+        Dim kigou As Integer = minus + kakko1 + kakko2
+        Dim hankaku As Integer = countchar(sss, " ")
+        Dim zenkaku As Integer = countchar(sss, "　")
+        mozisu = sss.Length - enzan - kigou - hankaku - zenkaku
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
 
     End Function
     Public Function rutonaka2(ByVal itix As Integer, ByVal itiy As Integer, ByVal fugo As Integer, ByVal sn As String) As Integer

@@ -433,24 +433,23 @@ Public Class Form83
         Return ss.Length - ss2.Length
     End Function
     Function dotsu(sss As String) As Integer
-        Dim maka, warukei, tasu, hira, kakko, hikaku As Integer
-        Dim kos, koms, osps, hiras, kakkos As Integer
-        tasu = countchar(sss, "×")
-        warukei = countchar(sss, "÷")
-        hikaku = countchar(sss, "＋")
-        kos = tasu + warukei + hikaku
-        hira = countchar(sss, "-")
-        hiras = hira
-        kakko = countchar(sss, "(")
-        kakkos = kakko
-        kakkos += countchar(sss, ")")
-        koms = kakkos + hiras
-        osps = countchar(sss, " ")
-        maka = sss.Length - kos - koms - osps - countchar(sss, "　")
+        Dim mozisu, waru, kakeru, minus, kakko1, plus As Integer
+        Dim enzan, kigou, hankaku, kakko As Integer
+        kakeru = countchar(sss, "×")
+        waru = countchar(sss, "÷")
+        plus = countchar(sss, "＋")
+        enzan = kakeru + waru + plus
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko = kakko1
+        kakko += countchar(sss, ")")
+        kigou = kakko + minus
+        hankaku = countchar(sss, " ")
+        mozisu = sss.Length - enzan - kigou - hankaku - countchar(sss, "　")
         ' Estimates the pixel width of an expression. Each ordinary character counts 30 px; ×, ÷
         ' and full-width ＋ count 31; ASCII "-" and parentheses count 18; an ASCII space counts 15;
         ' a full-width space counts 40; and 7 px is added. "(-3)" gives 30 + 3×18 + 7 = 91.
-        dotsu = maka * 30 + kos * 31 + koms * 18 + osps * 15 + countchar(sss, "　") * 40 + 7
+        dotsu = mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + countchar(sss, "　") * 40 + 7
 
     End Function
     Function rutonaka2(itix As Integer, itiy As Integer, fugo As Integer, sn As String) As Integer

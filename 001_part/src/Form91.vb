@@ -937,21 +937,19 @@ Public Class Form91
     End Function
     ''式の表示幅
     Public Function dotsu(sss As String) As Integer
-        Dim n0, n1, n2, n3, n4, n5, n6 As Integer
-        n0 = countchar(sss, "×")
-        n1 = countchar(sss, "÷")
-        n2 = countchar(sss, "＋")
-        Dim naif As Integer = n0 + n1 + n2
-        n3 = countchar(sss, "-")
-        n4 = countchar(sss, "(")
-        n5 = countchar(sss, ")")
-        Dim naib As Integer = n3 + n4 + n5
-        n6 = countchar(sss, " ")
-        Dim spa As Integer = n6
-        Dim n9 As Integer = countchar(sss, "　")
-        Dim nitibu As Integer = n9
-        Dim naid As Integer = sss.Length - naif - naib - spa - nitibu
-        Return naid * 30 + naif * 31 + naib * 18 + spa * 15 + nitibu * 40 + 7
+        Dim kakeru, waru, plus, minus, kakko1, kakko2, hankaku As Integer
+        kakeru = countchar(sss, "×")
+        waru = countchar(sss, "÷")
+        plus = countchar(sss, "＋")
+        Dim enzan As Integer = kakeru + waru + plus
+        minus = countchar(sss, "-")
+        kakko1 = countchar(sss, "(")
+        kakko2 = countchar(sss, ")")
+        Dim kigou As Integer = minus + kakko1 + kakko2
+        hankaku = countchar(sss, " ")
+        Dim zenkaku As Integer = countchar(sss, "　")
+        Dim mozisu As Integer = sss.Length - enzan - kigou - hankaku - zenkaku
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
     End Function
     ''符号付√の２乗
     Function rutonaka2(itix As Integer, itiy As Integer, fugo As Integer, sn As String) As Integer

@@ -483,21 +483,18 @@ Public Class Form93
     ''' For "(-3)" that is 30 + 3×18 + 7 = 91.
     ''' </summary>
     Public Function dotsu(sss As String) As Integer
-        Dim kakezan As Integer = countchar(sss, "×")
+        Dim kakeru As Integer = countchar(sss, "×")
         Dim waru As Integer = countchar(sss, "÷")
-        Dim tasu As Integer = countchar(sss, "＋")
-        Dim kijutu As Integer = kakezan + waru + tasu
-        Dim hihu As Integer = countchar(sss, "-")
-        Dim kkakko As Integer = countchar(sss, "(")
-        Dim hkakko As Integer = countchar(sss, ")")
-        Dim kakko As Integer = hihu + kkakko + hkakko
-        Dim kuhakuhankaku As Integer = countchar(sss, " ")
-        Dim kuhakuhan As Integer = kuhakuhankaku
-        Dim kuhakuzen As Integer = countchar(sss, "　")
-        Dim kuhakuzen2 As Integer = kuhakuzen
-        Dim numsosan As Integer = sss.Length - kijutu - kakko - kuhakuhan - kuhakuzen
-        Dim ss As Integer = numsosan * 30 + kijutu * 31 + kakko * 18 + kuhakuhan * 15 + kuhakuzen * 40 + 7
-        Return ss
+        Dim plus As Integer = countchar(sss, "＋")
+        Dim enzan As Integer = kakeru + waru + plus
+        Dim minus As Integer = countchar(sss, "-")
+        Dim kakko1 As Integer = countchar(sss, "(")
+        Dim kakko2 As Integer = countchar(sss, ")")
+        Dim kigou As Integer = minus + kakko1 + kakko2
+        Dim hankaku As Integer = countchar(sss, " ")
+        Dim zenkaku As Integer = countchar(sss, "　")
+        Dim mozisu As Integer = sss.Length - enzan - kigou - hankaku - zenkaku
+        Return mozisu * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
     End Function
     Public Function rutonaka2(itix As Integer, itiy As Integer, fugo As Integer, sn As String) As Integer
         Dim itox As Integer
