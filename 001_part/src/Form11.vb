@@ -478,12 +478,12 @@ Public Class Form11
         Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(p20)
 
-        Dim fnt20 As New Font("Arial", 20)
+        Dim fn As New Font("Arial", 20)
         g.FillRectangle(Brushes.PaleTurquoise, 0, 0, 170, 124)
-        g.DrawString("答えを入れ", fnt20, Brushes.SlateGray, 13, 25)
-        g.DrawString("解答クリック", fnt20, Brushes.DimGray, 10, 65)
+        g.DrawString("答えを入れ", fn, Brushes.SlateGray, 13, 25)
+        g.DrawString("解答クリック", fn, Brushes.DimGray, 10, 65)
         g.Dispose()
-        fnt20.Dispose()
+        fn.Dispose()
         PictureBox3.Image = p20
 
     End Sub
@@ -492,12 +492,12 @@ Public Class Form11
         Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(p20)
 
-        Dim fnt20 As New Font("Arial", 40, FontStyle.Bold)
+        Dim fn As New Font("Arial", 40, FontStyle.Bold)
         g.FillEllipse(Brushes.LightCyan, 0, 0, 170, 124)
 
-        g.DrawString("正解", fnt20, Brushes.Violet, 16, 36)
+        g.DrawString("正解", fn, Brushes.Violet, 16, 36)
         g.Dispose()
-        fnt20.Dispose()
+        fn.Dispose()
         PictureBox3.Image = p20
 
     End Sub
@@ -505,12 +505,12 @@ Public Class Form11
         Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(p20)
 
-        Dim fnt20 As New Font("Arial", 30)
+        Dim fn As New Font("Arial", 30)
         g.FillEllipse(Brushes.Yellow, 0, 0, 170, 124)
         g.FillRectangle(Brushes.Yellow, 10, 10, 150, 104)
-        g.DrawString("間違い", fnt20, Brushes.Gray, 16, 39)
+        g.DrawString("間違い", fn, Brushes.Gray, 16, 39)
         g.Dispose()
-        fnt20.Dispose()
+        fn.Dispose()
         PictureBox3.Image = p20
 
     End Sub
@@ -519,13 +519,13 @@ Public Class Form11
         Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(p20)
 
-        Dim fnt20 As New Font("Arial", 20)
+        Dim fn As New Font("Arial", 20)
 
         g.FillRectangle(Brushes.Moccasin, 0, 0, 170, 124)
-        g.DrawString("次の問題を", fnt20, Brushes.SlateGray, 13, 25)
-        g.DrawString("　クリック", fnt20, Brushes.DimGray, 20, 65)
+        g.DrawString("次の問題を", fn, Brushes.SlateGray, 13, 25)
+        g.DrawString("　クリック", fn, Brushes.DimGray, 20, 65)
         g.Dispose()
-        fnt20.Dispose()
+        fn.Dispose()
         PictureBox3.Image = p20
 
     End Sub

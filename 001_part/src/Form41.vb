@@ -301,58 +301,58 @@ Public Class Form41
     End Sub
 
     Public Sub kaitomae()
-        Dim tango As New Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim sg As Graphics = Graphics.FromImage(tango)
-        Dim bin As New Font("Arial", 20)
-        sg.FillRectangle(Brushes.PaleTurquoise, 0, 0, 170, 124)
-        sg.DrawString("答えを入れ", bin, Brushes.SlateGray, 13, 25)
-        sg.DrawString("解答クリック", bin, Brushes.DimGray, 10, 65)
+        Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(p20)
+        Dim fn As New Font("Arial", 20)
+        g.FillRectangle(Brushes.PaleTurquoise, 0, 0, 170, 124)
+        g.DrawString("答えを入れ", fn, Brushes.SlateGray, 13, 25)
+        g.DrawString("解答クリック", fn, Brushes.DimGray, 10, 65)
 
-        sg.Dispose()
-        bin.Dispose()
+        g.Dispose()
+        fn.Dispose()
 
-        PictureBox3.Image = tango
+        PictureBox3.Image = p20
 
     End Sub
     Public Sub kaitogosei()
-        Dim tango As New Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim sg As Graphics = Graphics.FromImage(tango)
-        Dim bin As New Font("Arial", 40, FontStyle.Bold)
-        sg.FillEllipse(Brushes.LightCyan, 0, 0, 170, 124)
-        sg.DrawString("正解", bin, Brushes.Violet, 16, 36)
+        Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(p20)
+        Dim fn As New Font("Arial", 40, FontStyle.Bold)
+        g.FillEllipse(Brushes.LightCyan, 0, 0, 170, 124)
+        g.DrawString("正解", fn, Brushes.Violet, 16, 36)
 
-        sg.Dispose()
-        bin.Dispose()
+        g.Dispose()
+        fn.Dispose()
 
-        PictureBox3.Image = tango
+        PictureBox3.Image = p20
 
     End Sub
     Public Sub kaitogomati()
-        Dim tango As New Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim sg As Graphics = Graphics.FromImage(tango)
-        Dim bin As New Font("Arial", 30)
-        sg.FillEllipse(Brushes.Yellow, 0, 0, 170, 124)
-        sg.FillRectangle(Brushes.Yellow, 10, 10, 150, 104)
-        sg.DrawString("間違い", bin, Brushes.Gray, 16, 39)
-        sg.Dispose()
-        bin.Dispose()
+        Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(p20)
+        Dim fn As New Font("Arial", 30)
+        g.FillEllipse(Brushes.Yellow, 0, 0, 170, 124)
+        g.FillRectangle(Brushes.Yellow, 10, 10, 150, 104)
+        g.DrawString("間違い", fn, Brushes.Gray, 16, 39)
+        g.Dispose()
+        fn.Dispose()
 
-        PictureBox3.Image = tango
+        PictureBox3.Image = p20
 
     End Sub
     Public Sub tokikata()
 
-        Dim tango As New Bitmap(PictureBox3.Width, PictureBox3.Height)
-        Dim sg As Graphics = Graphics.FromImage(tango)
-        Dim bin As New Font("Arial", 20)
-        sg.FillRectangle(Brushes.Moccasin, 0, 0, 170, 124)
-        sg.DrawString("次の問題を", bin, Brushes.SlateGray, 13, 25)
-        sg.DrawString("　クリック", bin, Brushes.DimGray, 20, 65)
+        Dim p20 As New Bitmap(PictureBox3.Width, PictureBox3.Height)
+        Dim g As Graphics = Graphics.FromImage(p20)
+        Dim fn As New Font("Arial", 20)
+        g.FillRectangle(Brushes.Moccasin, 0, 0, 170, 124)
+        g.DrawString("次の問題を", fn, Brushes.SlateGray, 13, 25)
+        g.DrawString("　クリック", fn, Brushes.DimGray, 20, 65)
 
-        sg.Dispose()
-        bin.Dispose()
+        g.Dispose()
+        fn.Dispose()
 
-        PictureBox3.Image = tango
+        PictureBox3.Image = p20
 
     End Sub
 
@@ -371,19 +371,19 @@ Public Class Form41
 
         ' monsu / 10 is floating division, so Ceiling gives 1 for problems 1 to 10.
         monsux = Math.Ceiling(monsu / 10)
-        Dim tango1 As New Bitmap(PictureBox1.Image)
+        Dim p As New Bitmap(PictureBox1.Image)
         Dim g As Graphics = Graphics.FromImage(canvasall)
 
         g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         If Form42.PictureBox1.Image IsNot Nothing Then
-            Dim kirokuuu As New Bitmap(Form42.PictureBox1.Image)
-            g.DrawImage(kirokuuu, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
-            kirokuuu.Dispose()
+            Dim p1 As New Bitmap(Form42.PictureBox1.Image)
+            g.DrawImage(p1, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
+            p1.Dispose()
         End If
 
-        g.DrawImage(tango1, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.DrawImage(p, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
         g.Dispose()
-        tango1.Dispose()
+        p.Dispose()
 
         Form42.PictureBox1.Image = canvasall
 
@@ -399,21 +399,21 @@ Public Class Form41
         End If
 
         monsux = Math.Ceiling(monsu / 10)
-        Dim tango1 As New Bitmap(PictureBox1.Image)
+        Dim p As New Bitmap(PictureBox1.Image)
         Dim g As Graphics = Graphics.FromImage(canvasall)
 
         g.InterpolationMode = Drawing2D.InterpolationMode.HighQualityBicubic
         If Form42.PictureBox1.Image IsNot Nothing Then
-            Dim kirokuuu As New Bitmap(Form42.PictureBox1.Image)
-            g.DrawImage(kirokuuu, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
-            kirokuuu.Dispose()
+            Dim p1 As New Bitmap(Form42.PictureBox1.Image)
+            g.DrawImage(p1, 0, 0, Form42.PictureBox1.Width, Form42.PictureBox1.Height)
+            p1.Dispose()
         End If
 
         ' monde drew the unanswered problem into this same slot. Redrawing it with the marked
         ' answer and only then advancing monsu keeps one slot per problem.
-        g.DrawImage(tango1, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
+        g.DrawImage(p, (monsux - 1) * 250, (monsuy - 1) * 50, 200, 50)
         g.Dispose()
-        tango1.Dispose()
+        p.Dispose()
 
         Form42.PictureBox1.Image = canvasall
 
@@ -452,8 +452,8 @@ Public Class Form41
         Button2.Hide()
         Button1.Show()
 
-        Dim tango1 As New Bitmap(PictureBox1.Image)
-        Dim g As Graphics = Graphics.FromImage(tango1)
+        Dim p As New Bitmap(PictureBox1.Image)
+        Dim g As Graphics = Graphics.FromImage(p)
 
         ' uekai is set to 3 when a problem is made. An empty answer restores the buttons and
         ' leaves without scoring or recording.
@@ -462,7 +462,7 @@ Public Class Form41
                 Button1.Hide()
                 Button2.Show()
                 g.Dispose()
-                tango1.Dispose()
+                p.Dispose()
                 Exit Sub
             End If
             han = False
@@ -491,31 +491,31 @@ Public Class Form41
         ' shown, including the current one.
         Label10.Text = (Integer.Parse(Label8.Text) * 100 / Integer.Parse(Label6.Text)).ToString
 
-        Dim ia, iwk, ily As Integer
-        Dim smj, smjr As String
+        Dim zikei, angle, ct As Integer
+        Dim lfstr, rgstr As String
 
-        ia = TextBox5.Text.IndexOf("√")
+        zikei = TextBox5.Text.IndexOf("√")
 
         ' Assumes about 29 px per character at the 40-pt font, so the bar starts just after the √.
         ' For "6√6" it starts at x 514.
-        ily = ia * 29 + 490 - 5
+        ct = zikei * 29 + 490 - 5
 
         If uekai = 3 Then
-            If ia = -1 Then
+            If zikei = -1 Then
                 g.DrawString(TextBox5.Text, fnt, Brushes.Black, 450, 40)
             Else
-                smj = TextBox5.Text.Substring(0, ia + 1)
-                smjr = TextBox5.Text.Substring(ia + 1)  ';ルート内部
+                lfstr = TextBox5.Text.Substring(0, zikei + 1)
+                rgstr = TextBox5.Text.Substring(zikei + 1)  ';ルート内部
                 ' The bar spans the radicand plus 15 px.
-                iwk = smjr.Length * 29 + 15
-                g.DrawString(smj, fnt, Brushes.Black, 450, 40)
-                g.DrawLine(rutopen, ily, 45, ily + iwk, 45)
-                g.DrawString(smjr, fnt, Brushes.Black, ily, 40)
+                angle = rgstr.Length * 29 + 15
+                g.DrawString(lfstr, fnt, Brushes.Black, 450, 40)
+                g.DrawLine(rutopen, ct, 45, ct + angle, 45)
+                g.DrawString(rgstr, fnt, Brushes.Black, ct, 40)
             End If
         End If
 
         g.Dispose()
-        PictureBox1.Image = tango1
+        PictureBox1.Image = p
         PictureBox1.BringToFront()
 
         kaitohan = True

@@ -401,47 +401,47 @@ Public Class Form91
     Sub kaitomae()
         Dim bmp As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
-        Dim fontLcd As System.Drawing.Font = New Font("Arial", 20)
+        Dim fn As System.Drawing.Font = New Font("Arial", 20)
         '矩形の塗りつぶし
         g.FillRectangle(Brushes.PaleTurquoise, 0, 0, 170, 124)
-        g.DrawString("答えを入れ", fontLcd, Brushes.SlateGray, 13, 25)
-        g.DrawString("解答クリック", fontLcd, Brushes.DimGray, 10, 65)
+        g.DrawString("答えを入れ", fn, Brushes.SlateGray, 13, 25)
+        g.DrawString("解答クリック", fn, Brushes.DimGray, 10, 65)
         g.Dispose()
-        fontLcd.Dispose()
+        fn.Dispose()
         PictureBox3.Image = bmp
     End Sub
     Sub kaitogosei()
         Dim bmp As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
 
-        Dim fontLcd As System.Drawing.Font = New Font("Arial", 40, FontStyle.Bold)
+        Dim fn As System.Drawing.Font = New Font("Arial", 40, FontStyle.Bold)
         g.FillEllipse(Brushes.LightCyan, 0, 0, 170, 124)
-        g.DrawString("正解", fontLcd, Brushes.Violet, 16, 36)
+        g.DrawString("正解", fn, Brushes.Violet, 16, 36)
         g.Dispose()
-        fontLcd.Dispose()
+        fn.Dispose()
         PictureBox3.Image = bmp
     End Sub
     Sub kaitogomati()
         Dim bmp As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
-        Dim fontLcd As System.Drawing.Font = New Font("Arial", 30)
+        Dim fn As System.Drawing.Font = New Font("Arial", 30)
         g.FillEllipse(Brushes.Yellow, 0, 0, 170, 124)
         g.FillRectangle(Brushes.Yellow, 10, 10, 150, 104)
-        g.DrawString("間違い", fontLcd, Brushes.Gray, 16, 39)
+        g.DrawString("間違い", fn, Brushes.Gray, 16, 39)
         g.Dispose()
-        fontLcd.Dispose()
+        fn.Dispose()
         PictureBox3.Image = bmp
     End Sub
     Sub tokikata()
         Dim bmp As New Bitmap(PictureBox3.Width, PictureBox3.Height)
         Dim g As Graphics = Graphics.FromImage(bmp)
-        Dim fontLcd As System.Drawing.Font = New Font("Arial", 20)
+        Dim fn As System.Drawing.Font = New Font("Arial", 20)
         '矩形の塗りつぶし
         g.FillRectangle(Brushes.Moccasin, 0, 0, 170, 124)
-        g.DrawString("次の問題を", fontLcd, Brushes.SlateGray, 13, 25)
-        g.DrawString("　クリック", fontLcd, Brushes.DimGray, 20, 65)
+        g.DrawString("次の問題を", fn, Brushes.SlateGray, 13, 25)
+        g.DrawString("　クリック", fn, Brushes.DimGray, 20, 65)
         g.Dispose()
-        fontLcd.Dispose()
+        fn.Dispose()
         PictureBox3.Image = bmp
     End Sub
 
