@@ -101,7 +101,7 @@ Public Class Form73
     ''' usn is empty.
     ''' </summary>
     Function rutobun4(itix As Integer, itiy As Integer, musn As String, mssn As String, usn As String) As Integer
-        Dim keykita As Integer
+        Dim bun As Integer
         Dim yyy As Integer
         If musn = "1" Then musn = ""
         If mssn = "1" Then yyy = 25
@@ -136,8 +136,8 @@ Public Class Form73
 
         ggb.DrawImage(mgbb, itix, itiy + yyy)
         ' Example: usn "3", musn "2" gives 38 + 54 + 15 = 107.
-        keykita = 38 + 27 * kotanaisou.Length + 15
-        Return keykita
+        bun = 38 + 27 * kotanaisou.Length + 15
+        Return bun
 
     End Function
 
@@ -146,7 +146,7 @@ Public Class Form73
     ''' 0 when usn or ssn is empty.
     ''' </summary>
     Function rutoyurika1(itix As Integer, itiy As Integer, musn As String, mssn As String, usn As String, ssn As String) As Integer
-        Dim keykita As Integer
+        Dim bun As Integer
         If musn = "1" Then musn = ""
         If mssn = "1" Then mssn = ""
 
@@ -154,13 +154,13 @@ Public Class Form73
             Return 0
         End If
 
-        Dim oya As String
-        ' oya is used only for its length. It sizes the fraction bar and the returned width, so it
-        ' must be at least as long as the wider line.
+        Dim nagatan As String
+        ' nagatan is used only for its length. It sizes the fraction bar and the returned width, so
+        ' it must be at least as long as the wider line.
         If usn.Length + musn.Length + 2 > mssn.Length Then
-            oya = musn + "√×" + usn + ssn
+            nagatan = musn + "√×" + usn + ssn
         Else
-            oya = mssn + "×" + ssn
+            nagatan = mssn + "×" + ssn
         End If
 
         Dim musnichi As Integer
@@ -213,14 +213,14 @@ Public Class Form73
         End If
 
 
-        gb.DrawLine(rutopen, 5, 53, 27 * oya.Length + 20 + 38, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 38, 53)
 
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        keykita = 38 + 27 * oya.Length + 15
+        bun = 38 + 27 * nagatan.Length + 15
 
-        Return keykita
+        Return bun
 
     End Function
 
@@ -229,7 +229,7 @@ Public Class Form73
     ''' Returns 0 when usn or ssn is empty.
     ''' </summary>
     Function rutoyurika(itix As Integer, itiy As Integer, musn As String, mssn As String, usn As String, ssn As String) As Integer
-        Dim keykita As Integer
+        Dim bun As Integer
 
         If musn = "1" Then musn = ""
         If mssn = "1" Then mssn = ""
@@ -238,11 +238,11 @@ Public Class Form73
             Return 0
         End If
 
-        Dim oya As String
+        Dim nagatan As String
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
-            oya = usn + musn + "×√" + ssn
+            nagatan = usn + musn + "×√" + ssn
         Else
-            oya = ssn + mssn + "×√" + ssn
+            nagatan = ssn + mssn + "×√" + ssn
         End If
 
         Dim musnichi As Integer
@@ -316,13 +316,13 @@ Public Class Form73
 
         End If
 
-        gb.DrawLine(rutopen, 5, 53, 27 * oya.Length + 20 + 38 + 55, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 38 + 55, 53)
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        keykita = 38 + 27 * oya.Length + 20 + 45
+        bun = 38 + 27 * nagatan.Length + 20 + 45
 
-        Return keykita
+        Return bun
 
 
     End Function
@@ -366,10 +366,8 @@ Public Class Form73
     ''' </summary>
     Function countchar(ss As String, ssc As String) As Integer
         Dim ss1 As String
-        Dim keykita As Integer
         ss1 = ss.Replace(ssc, "")
-        keykita = ss.Length - ss1.Length
-        Return keykita
+        Return ss.Length - ss1.Length
     End Function
 
     ''' <summary>
@@ -437,26 +435,26 @@ Public Class Form73
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        Dim keykita As Integer
-        keykita = 38 + 27 * kotani.Length + 11 + scolkotani
+        Dim bun As Integer
+        bun = 38 + 27 * kotani.Length + 11 + scolkotani
 
-        Return keykita
+        Return bun
 
 
     End Function
     Function rutobun2(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
 
         If usn = "" Or ssn = "" Then
             Return 0
         End If
 
-        Dim oya As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            oya = usn
+            nagatan = usn
         Else
-            oya = ssn
+            nagatan = ssn
         End If
         Dim usnone As Integer
 
@@ -487,14 +485,14 @@ Public Class Form73
 
         End If
 
-        gb.DrawLine(rutopen, 5, 53, 27 * oya.Length + 20 + 38 + 10, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 38 + 10, 53)
 
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        keykita = 38 + 27 * oya.Length + 20
+        bun = 38 + 27 * nagatan.Length + 20
 
-        Return keykita
+        Return bun
 
     End Function
 
@@ -504,7 +502,7 @@ Public Class Form73
     ''' </summary>
     Function rutosoto(itix As Integer, itiy As Integer, nsn As String, ssn As String, sisu As Integer) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
 
         If ssn = "" Then
             Return 0
@@ -534,10 +532,10 @@ Public Class Form73
         g.DrawLine(rutopen, 38, 5, nsn2.Length * 27 + 82 + scole + ssn.Length * 27, 5)
 
         ggb.DrawImage(mgaa, itix, itiy)
-        keykita = 38 + nsn2.Length * 27 + 34 + scole + ssn.Length * 27
+        bun = 38 + nsn2.Length * 27 + 34 + scole + ssn.Length * 27
 
 
-        Return keykita
+        Return bun
 
 
     End Function
@@ -547,7 +545,7 @@ Public Class Form73
     ''' </summary>
     Function rutosoto2(itix As Integer, itiy As Integer, nsn As String, ssn As String, sisu As Integer) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
 
         If nsn = "" Or ssn = "" Then
             Return 0
@@ -576,10 +574,10 @@ Public Class Form73
         g.DrawLine(rutopen, 38, 5, dsn.Length * 27 + 20 + 38 + 28 + scole - dank, 5)
 
         ggb.DrawImage(mgaa, itix, itiy)
-        keykita = 38 + dsn.Length * 27 + 10 + 18 + 10 + scole - dank
+        bun = 38 + dsn.Length * 27 + 10 + 18 + 10 + scole - dank
 
 
-        Return keykita
+        Return bun
 
 
     End Function
@@ -590,7 +588,7 @@ Public Class Form73
     ''' </summary>
     Function ruto4(itix As Integer, itiy As Integer, sn1 As String, sn2 As String, sn3 As String, sn4 As String) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
 
         If sn1 = "" Or sn2 = "" Or sn3 = "" Or sn4 = "" Then
             Return 0
@@ -610,17 +608,17 @@ Public Class Form73
         g.DrawLine(rutopen, 38, 5, 26 * dsn.Length + 120 + 27 - dank, 5)
 
         ggb.DrawImage(mgaa, itix, itiy)
-        keykita = 38 + 26 * dsn.Length + 120 + 5 + 27 - dank
+        bun = 38 + 26 * dsn.Length + 120 + 5 + 27 - dank
 
 
-        Return keykita
+        Return bun
 
 
     End Function
 
     Function ruto3(itix As Integer, itiy As Integer, sn1 As String, sn2 As String, sn3 As String) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
 
         If sn1 = "" Or sn2 = "" Or sn3 = "" Then
             Return 0
@@ -636,17 +634,17 @@ Public Class Form73
         g.DrawLine(rutopen, 38, 5, dsn.Length * 27 + 30 + 76, 5)
 
         ggb.DrawImage(mgaa, itix, itiy)
-        keykita = 38 + dsn.Length * 27 + 10 + 28 + 22
+        bun = 38 + dsn.Length * 27 + 10 + 28 + 22
 
 
-        Return keykita
+        Return bun
 
 
     End Function
 
     Function ruto(itix As Integer, itiy As Integer, sn As String) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
         If sn = "" Then
             Return 0
         End If
@@ -659,9 +657,9 @@ Public Class Form73
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        keykita = 38 + 27 * sn.Length + 10
+        bun = 38 + 27 * sn.Length + 10
 
-        Return keykita
+        Return bun
 
 
     End Function
@@ -672,7 +670,7 @@ Public Class Form73
     ''' </summary>
     Function rutokakko(itix As Integer, itiy As Integer, fugoa As Integer, sn As String, sisu As Integer) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
 
         If sn = "" Then
             Return 0
@@ -700,14 +698,14 @@ Public Class Form73
 
         If sisu > 1 Then
             g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + aaa, 0)
-            keykita = 38 + 27 * sn.Length + 65 + aaa
+            bun = 38 + 27 * sn.Length + 65 + aaa
         Else
-            keykita = 38 + 27 * sn.Length + 45 + aaa
+            bun = 38 + 27 * sn.Length + 45 + aaa
 
         End If
 
         ggb.DrawImage(mgaa, itix, itiy)
-        Return keykita
+        Return bun
 
 
     End Function
@@ -717,13 +715,13 @@ Public Class Form73
     ''' </summary>
     Function rutobun(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
         Dim xic As Integer
-        Dim oya As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            oya = usn
+            nagatan = usn
         Else
-            oya = ssn
+            nagatan = ssn
         End If
 
 
@@ -740,8 +738,8 @@ Public Class Form73
         gb.DrawImage(mgaa, 0, 0, 550, 160)
 
         gb.FillRectangle(Brushes.White, 38, 0, 45, 20)
-        gb.DrawLine(rutopen, 35, 5, 27 * oya.Length + 20 + 38, 5)
-        gb.DrawLine(rutopen, 40, 54, 27 * oya.Length + 20 + 35, 54)
+        gb.DrawLine(rutopen, 35, 5, 27 * nagatan.Length + 20 + 38, 5)
+        gb.DrawLine(rutopen, 40, 54, 27 * nagatan.Length + 20 + 35, 54)
 
         xic = Math.Abs(usn.Length - ssn.Length) * 27 / 2
         If usn.Length > ssn.Length Then
@@ -753,8 +751,8 @@ Public Class Form73
         End If
 
         ggb.DrawImage(mgbb, itix, itiy)
-        keykita = 38 + 27 * oya.Length + 15
-        Return keykita
+        bun = 38 + 27 * nagatan.Length + 15
+        Return bun
 
     End Function
 
@@ -764,14 +762,14 @@ Public Class Form73
     ''' </summary>
     Function rutobunkakko(itix As Integer, itiy As Integer, fugoa As Integer, usn As String, ssn As String, sisu As Integer) As Integer
 
-        Dim keykita As Integer
+        Dim bun As Integer
         Dim xic As Integer
         Dim xif As Integer
-        Dim oya As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            oya = usn
+            nagatan = usn
         Else
-            oya = ssn
+            nagatan = ssn
         End If
 
 
@@ -792,7 +790,7 @@ Public Class Form73
         End If
 
         '右かっこ
-        xif = 38 + 27 * oya.Length + 17 + 20 + fuga
+        xif = 38 + 27 * nagatan.Length + 17 + 20 + fuga
         g.DrawString(")", fnbig, Brushes.Black, xif, 0)
 
         gb.InterpolationMode = InterpolationMode.HighQualityBicubic
@@ -802,9 +800,9 @@ Public Class Form73
         'マイナス
         If fugoa = -1 Then gb.DrawString("-", fnbig, Brushes.Black, 20, 25)
         gb.FillRectangle(Brushes.White, 56 + fuga, 0, 45, 20)
-        gb.DrawLine(rutopen, 53 + fuga, 5, 27 * oya.Length + 78 + fuga, 5)
+        gb.DrawLine(rutopen, 53 + fuga, 5, 27 * nagatan.Length + 78 + fuga, 5)
 
-        gb.DrawLine(rutopen, 60 + fuga, 54, 27 * oya.Length + 75 + fuga, 54)
+        gb.DrawLine(rutopen, 60 + fuga, 54, 27 * nagatan.Length + 75 + fuga, 54)
         xic = Math.Abs(usn.Length - ssn.Length) * 27 / 2
         If usn.Length > ssn.Length Then
             gb.DrawString(usn, fnbig, Brushes.Black, 58 + fuga, 3)
@@ -817,16 +815,16 @@ Public Class Form73
 
 
         If sisu > 1 Then
-            gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * oya.Length + 55 + fuga, 0)
-            keykita = 38 + 27 * oya.Length + 60 + fuga
+            gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * nagatan.Length + 55 + fuga, 0)
+            bun = 38 + 27 * nagatan.Length + 60 + fuga
 
         Else
-            keykita = 38 + 27 * oya.Length + 53 + fuga
+            bun = 38 + 27 * nagatan.Length + 53 + fuga
 
         End If
 
         ggb.DrawImage(mgbb, itix, itiy)
-        Return keykita
+        Return bun
 
     End Function
     Private Sub PictureBox3_Click(sender As Object, e As EventArgs) Handles PictureBox3.Click
