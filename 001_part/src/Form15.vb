@@ -211,28 +211,28 @@ Public Class Form15
     ''' returns 38 + 27 + 11 + 14 = 90.
     ''' </summary>
     Public Function rutonaka2(itix As Integer, itiy As Integer, fugo As Integer, sn As String) As Integer
-        Dim sn468 As String
+        Dim sn2 As String
         Dim sisusa
         If sn = "" Then
             Return 0
 
         Else
             If fugo = -1 Then
-                sn468 = "(-" + sn + ")"
+                sn2 = "(-" + sn + ")"
                 sisusa = -4
             Else
-                sn468 = sn
+                sn2 = sn
                 sisusa = 14
             End If
 
             g.FillRectangle(Brushes.White, 0, 0, 350, 80)
             g.DrawString("√", fnbig, Brushes.Black, 0, 0)
-            g.DrawString(sn468, fnbig, Brushes.Black, 38, 0)
-            g.DrawString("2", fnsisu, Brushes.Black, 27 * sn468.Length + 38 - 8 + sisusa, 6)
+            g.DrawString(sn2, fnbig, Brushes.Black, 38, 0)
+            g.DrawString("2", fnsisu, Brushes.Black, 27 * sn2.Length + 38 - 8 + sisusa, 6)
 
-            g.DrawLine(rutopen, 38, 5, 27 * sn468.Length + 20 + 38 + sisusa, 5)
+            g.DrawLine(rutopen, 38, 5, 27 * sn2.Length + 20 + 38 + sisusa, 5)
             ggb.DrawImage(mgaa, itix, itiy)
-            Dim sannk As Integer = 38 + 27 * sn468.Length + 11 + sisusa
+            Dim sannk As Integer = 38 + 27 * sn2.Length + 11 + sisusa
             Return sannk
 
         End If

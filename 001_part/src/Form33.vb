@@ -425,11 +425,11 @@ matitudaga:
         If usn = "" Or ssn = "" Then
             Return 0
         End If
-        Dim ruesa As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            ruesa = usn
+            nagatan = usn
         Else
-            ruesa = ssn
+            nagatan = ssn
         End If
 
         ' Assigning the Double rounds half to even: a length gap of 1 gives 13.5 → 14, a gap of 3
@@ -453,11 +453,11 @@ matitudaga:
             gb.DrawString(ssn, fnbig, Brushes.Black, 38, 56)
             gb.DrawLine(rutopen, 38, 60, 27 * ssn.Length + 20 + 38, 60)
         End If
-        gb.DrawLine(rutopen, 5, 53, 27 * ruesa.Length + 20 + 38 + 10, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 38 + 10, 53)
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        modoti = 38 + 27 * ruesa.Length + 20
+        modoti = 38 + 27 * nagatan.Length + 20
 
         Return modoti
     End Function
@@ -607,11 +607,11 @@ matitudaga:
     ''' </summary>
     Function rutobun(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
         Dim modoti As Integer
-        Dim ruesa As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            ruesa = usn
+            nagatan = usn
         Else
-            ruesa = ssn
+            nagatan = ssn
         End If
         If ssn = "" And usn = "" Then
             Return 0
@@ -624,8 +624,8 @@ matitudaga:
         gb.DrawImage(mgaa, 0, 0, 350, 160)
 
         gb.FillRectangle(Brushes.White, 38, 0, 45, 20)
-        gb.DrawLine(rutopen, 35, 5, 27 * ruesa.Length + 20 + 38, 5)
-        gb.DrawLine(rutopen, 40, 54, 27 * ruesa.Length + 20 + 35, 54)
+        gb.DrawLine(rutopen, 35, 5, 27 * nagatan.Length + 20 + 38, 5)
+        gb.DrawLine(rutopen, 40, 54, 27 * nagatan.Length + 20 + 35, 54)
 
         Dim sa As Integer = Math.Abs((usn.Length - ssn.Length) * 27 / 2)
 
@@ -639,7 +639,7 @@ matitudaga:
 
         ggb.DrawImage(mgbb, itix, itiy)
 
-        modoti = 38 + 27 * ruesa.Length + 15
+        modoti = 38 + 27 * nagatan.Length + 15
 
         Return modoti
     End Function
@@ -647,11 +647,11 @@ matitudaga:
     Function rutobunkakko(itix As Integer, itiy As Integer, fugoa As Integer, usn As String, ssn As String, sisu As Integer) As Integer
         Dim modoti, sa As Integer
         Dim mgb As Integer
-        Dim ruesa As String
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            ruesa = usn
+            nagatan = usn
         Else
-            ruesa = ssn
+            nagatan = ssn
         End If
 
         If ssn = "" And usn = "" Then
@@ -669,7 +669,7 @@ matitudaga:
             g.DrawString("(√", fnbig, Brushes.Black, 0, 0)
             mgb = -2
         End If
-        sa = 38 + 27 * ruesa.Length + 17 + 20 + mgb
+        sa = 38 + 27 * nagatan.Length + 17 + 20 + mgb
 
         g.DrawString(")", fnbig, Brushes.Black, sa, 0)
 
@@ -681,8 +681,8 @@ matitudaga:
         End If
 
         gb.FillRectangle(Brushes.White, 56 + mgb, 0, 45, 20)
-        gb.DrawLine(rutopen, 53 + mgb, 5, 27 * ruesa.Length + 78 + mgb, 5)
-        gb.DrawLine(rutopen, 60 + mgb, 54, 27 * ruesa.Length + 75 + mgb, 54)
+        gb.DrawLine(rutopen, 53 + mgb, 5, 27 * nagatan.Length + 78 + mgb, 5)
+        gb.DrawLine(rutopen, 60 + mgb, 54, 27 * nagatan.Length + 75 + mgb, 54)
 
         Dim sa2 As Integer = Math.Abs((usn.Length - ssn.Length) * 27 / 2)
 
@@ -695,10 +695,10 @@ matitudaga:
         End If
 
         If sisu > 1 Then
-            gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * ruesa.Length + 55 + mgb, 0)
-            modoti = 38 + 27 * ruesa.Length + 60 + mgb
+            gb.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * nagatan.Length + 55 + mgb, 0)
+            modoti = 38 + 27 * nagatan.Length + 60 + mgb
         Else
-            modoti = 38 + 27 * ruesa.Length + 53 + mgb
+            modoti = 38 + 27 * nagatan.Length + 53 + mgb
         End If
 
         ggb.DrawImage(mgbb, itix, itiy)

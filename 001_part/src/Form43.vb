@@ -443,37 +443,37 @@ Public Class Form43
     Function rutobun2(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
         If usn = "" Or ssn = "" Then Return 0
 
-        Dim goukei1, mojenasido As Integer
-        Dim mojisuu As String
+        Dim goukei1, furi As Integer
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            mojisuu = usn
+            nagatan = usn
         Else
-            mojisuu = ssn
+            nagatan = ssn
         End If
         ' The shorter string is shifted right by half the length difference to centre it.
         ' Assigning to Integer rounds half to even, e.g. "12" over "3" gives 13.5, stored as 14.
-        mojenasido = Math.Abs(usn.Length - ssn.Length) * 27 / 2
+        furi = Math.Abs(usn.Length - ssn.Length) * 27 / 2
 
         gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
         If usn.Length > ssn.Length Then
             gb.DrawString("√", fnbig, Brushes.Black, 0, 0)
             gb.DrawString(usn, fnbig, Brushes.Black, 38, 1)
             gb.DrawLine(rutopen, 38, 5, 27 * usn.Length + 20 + 38, 5)
-            gb.DrawString("√", fnbig, Brushes.Black, mojenasido, 55)
-            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + mojenasido, 56)
-            gb.DrawLine(rutopen, 38 + mojenasido, 60, 27 * ssn.Length + 20 + 38 + mojenasido, 60)
+            gb.DrawString("√", fnbig, Brushes.Black, furi, 55)
+            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + furi, 56)
+            gb.DrawLine(rutopen, 38 + furi, 60, 27 * ssn.Length + 20 + 38 + furi, 60)
         Else
-            gb.DrawString("√", fnbig, Brushes.Black, mojenasido, 0)
-            gb.DrawString(usn, fnbig, Brushes.Black, 38 + mojenasido, 1)
-            gb.DrawLine(rutopen, 38 + mojenasido, 5, 27 * usn.Length + 20 + 38 + mojenasido, 5)
+            gb.DrawString("√", fnbig, Brushes.Black, furi, 0)
+            gb.DrawString(usn, fnbig, Brushes.Black, 38 + furi, 1)
+            gb.DrawLine(rutopen, 38 + furi, 5, 27 * usn.Length + 20 + 38 + furi, 5)
             gb.DrawString("√", fnbig, Brushes.Black, 0, 55)
             gb.DrawString(ssn, fnbig, Brushes.Black, 38, 56)
             gb.DrawLine(rutopen, 38, 60, 27 * ssn.Length + 20 + 38, 60)
         End If
 
-        gb.DrawLine(rutopen, 5, 53, 27 * mojisuu.Length + 20 + 38 + 10, 53)
+        gb.DrawLine(rutopen, 5, 53, 27 * nagatan.Length + 20 + 38 + 10, 53)
         ggb.DrawImage(mgbb, itix, itiy)
-        goukei1 = 38 + 27 * mojisuu.Length + 20
+        goukei1 = 38 + 27 * nagatan.Length + 20
         Return goukei1
     End Function
     ''' <summary>
@@ -598,12 +598,12 @@ Public Class Form43
         Return goukei1
     End Function
     Function rutobun(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
-        Dim goukei1, mojenasido As Integer
-        Dim mojisuu As String
+        Dim goukei1, furi As Integer
+        Dim nagatan As String
         If usn.Length > ssn.Length Then
-            mojisuu = usn
+            nagatan = usn
         Else
-            mojisuu = ssn
+            nagatan = ssn
         End If
 
         If ssn = "" And usn = "" Then Return 0
@@ -617,20 +617,20 @@ Public Class Form43
         gb.DrawImage(mgaa, 0, 0, 350, 160)
 
         gb.FillRectangle(Brushes.White, 38, 0, 45, 20)
-        gb.DrawLine(rutopen, 35, 5, 27 * mojisuu.Length + 20 + 38, 5)
-        gb.DrawLine(rutopen, 40, 54, 27 * mojisuu.Length + 20 + 35, 54)
-        mojenasido = Math.Abs(usn.Length - ssn.Length) * 27 / 2
+        gb.DrawLine(rutopen, 35, 5, 27 * nagatan.Length + 20 + 38, 5)
+        gb.DrawLine(rutopen, 40, 54, 27 * nagatan.Length + 20 + 35, 54)
+        furi = Math.Abs(usn.Length - ssn.Length) * 27 / 2
         If usn.Length > ssn.Length Then
 
             gb.DrawString(usn, fnbig, Brushes.Black, 38, 3)
-            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + mojenasido, 50)
+            gb.DrawString(ssn, fnbig, Brushes.Black, 38 + furi, 50)
         Else
-            gb.DrawString(usn, fnbig, Brushes.Black, 38 + mojenasido, 3)
+            gb.DrawString(usn, fnbig, Brushes.Black, 38 + furi, 3)
             gb.DrawString(ssn, fnbig, Brushes.Black, 38, 50)
 
         End If
         ggb.DrawImage(mgbb, itix, itiy)
-        goukei1 = 38 + 27 * mojisuu.Length + 15
+        goukei1 = 38 + 27 * nagatan.Length + 15
         Return goukei1
     End Function
     ''' <summary>
@@ -638,7 +638,7 @@ Public Class Form43
     ''' fugoa -1 is drawn separately at mid-height.
     ''' </summary>
     Function rutobunkakko(itix As Integer, itiy As Integer, fugoa As Integer, usn As String, ssn As String, sisu As Integer) As Integer
-        Dim goukei1, mojenasido, k32 As Integer
+        Dim goukei1, furi, k32 As Integer
         Dim s31 As String
         If usn.Length > ssn.Length Then
             s31 = usn
@@ -665,12 +665,12 @@ Public Class Form43
         gb.FillRectangle(Brushes.White, 56 + k32, 0, 45, 20)
         gb.DrawLine(rutopen, 53 + k32, 5, 27 * s31.Length + 78 + k32, 5)
         gb.DrawLine(rutopen, 60 + k32, 54, 27 * s31.Length + 75 + k32, 54)
-        mojenasido = Math.Abs(usn.Length - ssn.Length) * 27 / 2
+        furi = Math.Abs(usn.Length - ssn.Length) * 27 / 2
         If usn.Length > ssn.Length Then
             gb.DrawString(usn, fnbig, Brushes.Black, 58 + k32, 3)
-            gb.DrawString(ssn, fnbig, Brushes.Black, 58 + mojenasido + k32, 50)
+            gb.DrawString(ssn, fnbig, Brushes.Black, 58 + furi + k32, 50)
         Else
-            gb.DrawString(usn, fnbig, Brushes.Black, 58 + mojenasido + k32, 3)
+            gb.DrawString(usn, fnbig, Brushes.Black, 58 + furi + k32, 3)
             gb.DrawString(ssn, fnbig, Brushes.Black, 58 + k32, 50)
 
         End If

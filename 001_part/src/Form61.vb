@@ -819,7 +819,7 @@ Public Class Form61
             rutobun2 = 0
             Exit Function
         Else
-            Dim ruble As Integer
+            Dim furi As Integer
             Dim txmax As String
             If usn.Length > ssn.Length Then
                 txmax = usn
@@ -828,20 +828,20 @@ Public Class Form61
             End If
             ' Storing the Double in an Integer rounds it: a difference of 1 gives 13.5, stored as
             ' 14.
-            ruble = Math.Abs(usn.Length - ssn.Length) * 27 / 2
+            furi = Math.Abs(usn.Length - ssn.Length) * 27 / 2
             gb.FillRectangle(Brushes.White, 0, 0, 350, 160)
 
             If usn.Length > ssn.Length Then '計算の結果分母が大きく，そこにあわせる場合
                 gb.DrawString("√", fnbig, Brushes.Black, 0, 0)
                 gb.DrawString(usn, fnbig, Brushes.Black, 38, 1)
                 gb.DrawLine(rutopen, 38, 5, 27 * usn.Length + 20 + 38, 5)
-                gb.DrawString("√", fnbig, Brushes.Black, ruble, 55)
-                gb.DrawString(ssn, fnbig, Brushes.Black, 38 + ruble, 56)
-                gb.DrawLine(rutopen, 38 + ruble, 60, 27 * ssn.Length + 20 + 38 + ruble, 60)
+                gb.DrawString("√", fnbig, Brushes.Black, furi, 55)
+                gb.DrawString(ssn, fnbig, Brushes.Black, 38 + furi, 56)
+                gb.DrawLine(rutopen, 38 + furi, 60, 27 * ssn.Length + 20 + 38 + furi, 60)
             Else
-                gb.DrawString("√", fnbig, Brushes.Black, ruble, 0)
-                gb.DrawString(usn, fnbig, Brushes.Black, 38 + ruble, 1)
-                gb.DrawLine(rutopen, 38 + ruble, 5, 27 * usn.Length + 20 + 38 + ruble, 5)
+                gb.DrawString("√", fnbig, Brushes.Black, furi, 0)
+                gb.DrawString(usn, fnbig, Brushes.Black, 38 + furi, 1)
+                gb.DrawLine(rutopen, 38 + furi, 5, 27 * usn.Length + 20 + 38 + furi, 5)
                 gb.DrawString("√", fnbig, Brushes.Black, 0, 55)
                 gb.DrawString(ssn, fnbig, Brushes.Black, 38, 56)
                 gb.DrawLine(rutopen, 38, 60, 27 * ssn.Length + 20 + 38, 60)
@@ -969,7 +969,7 @@ Public Class Form61
     '元の数字を図示するのは止める
     Public Function rutobun(itix As Integer, itiy As Integer, usn As String, ssn As String) As Integer
         ' A fraction under a single root, returning 0 only when both strings are empty.
-        Dim ruble As Integer
+        Dim furi As Integer
         Dim txmax As String
         If usn.Length > ssn.Length Then
             txmax = usn
@@ -990,12 +990,12 @@ Public Class Form61
             gb.DrawLine(rutopen, 43 - 3, 54, 27 * txmax.Length + 20 + 35, 54)
 
             '公式文字．＿．
-            ruble = Math.Abs(usn.Length - ssn.Length) * 27 / 2 '小さい方の開始点が真ん中から外れるずれる長さ
+            furi = Math.Abs(usn.Length - ssn.Length) * 27 / 2 '小さい方の開始点が真ん中から外れるずれる長さ
             If usn.Length > ssn.Length Then 'usnの方が大きく開始位置をssnの開始位置が文字数に応じてずれる
                 gb.DrawString(usn, fnbig, Brushes.Black, 38, 3)
-                gb.DrawString(ssn, fnbig, Brushes.Black, 38 + ruble, 50)
+                gb.DrawString(ssn, fnbig, Brushes.Black, 38 + furi, 50)
             Else 'ssnの方が大きく開始位置が文字数に応じてずれる
-                gb.DrawString(usn, fnbig, Brushes.Black, 38 + ruble, 3)
+                gb.DrawString(usn, fnbig, Brushes.Black, 38 + furi, 3)
                 gb.DrawString(ssn, fnbig, Brushes.Black, 38, 50)
             End If
 
@@ -1008,7 +1008,7 @@ Public Class Form61
     ''' above 1. Returns 0 only when both strings are empty.
     ''' </summary>
     Public Function rutobunkakko(itix As Integer, itiy As Integer, fugoa As Integer, usn As String, ssn As String, sisu As Integer) As Integer
-        Dim ruble As Integer
+        Dim furi As Integer
         Dim txmax As String
 
         If usn.Length > ssn.Length Then
@@ -1041,12 +1041,12 @@ Public Class Form61
             gb.DrawLine(rutopen, 8 + 2 + 50 + fm, 54, 27 * txmax.Length + 20 + 55 + fm, 54)
 
             '公式文字．＿．
-            ruble = Math.Abs(usn.Length - ssn.Length) * 27 / 2 '小さい方の開始点が真ん中から外れるずれる長さ
+            furi = Math.Abs(usn.Length - ssn.Length) * 27 / 2 '小さい方の開始点が真ん中から外れるずれる長さ
             If usn.Length > ssn.Length Then 'usnの方が大きく開始位置をssnの開始位置が文字数に応じてずれる
                 gb.DrawString(usn, fnbig, Brushes.Black, 38 + 20 + fm, 3)
-                gb.DrawString(ssn, fnbig, Brushes.Black, 38 + ruble + 20 + fm, 50)
+                gb.DrawString(ssn, fnbig, Brushes.Black, 38 + furi + 20 + fm, 50)
             Else 'ssnの方が大きく開始位置が文字数に応じてずれる
-                gb.DrawString(usn, fnbig, Brushes.Black, 38 + ruble + 20 + fm, 3)
+                gb.DrawString(usn, fnbig, Brushes.Black, 38 + furi + 20 + fm, 3)
                 gb.DrawString(ssn, fnbig, Brushes.Black, 38 + 20 + fm, 50)
             End If
             If sisu > 1 Then

@@ -547,8 +547,8 @@ Public Class Form81
         ' 66.6666666666667.
         han = False
         Label10.Text = (Integer.Parse(Label8.Text) * 100 / Integer.Parse(Label6.Text)).ToString
-        Dim ten, ss, len, Hankei As Integer
-        Dim chahu, s1 As String
+        Dim ten, ss, len, furi As Integer
+        Dim rgstr, lfstr As String
 
         If uekai = 3 Then
             ss = TextBox5.Text.IndexOf("√")
@@ -558,12 +558,12 @@ Public Class Form81
             If ss = -1 Then
                 gg.DrawString(TextBox5.Text, fnt, Brushes.Black, 450, 40)
             Else
-                s1 = TextBox5.Text.Substring(0, ss + 1)
-                chahu = TextBox5.Text.Substring(ss + 1)
-                ten = chahu.Length * 29 + 15
-                gg.DrawString(s1, fnt, Brushes.Black, 450, 40)
+                lfstr = TextBox5.Text.Substring(0, ss + 1)
+                rgstr = TextBox5.Text.Substring(ss + 1)
+                ten = rgstr.Length * 29 + 15
+                gg.DrawString(lfstr, fnt, Brushes.Black, 450, 40)
                 gg.DrawLine(rutopen, len, 45, len + ten, 45)
-                gg.DrawString(chahu, fnt, Brushes.Black, len, 40)
+                gg.DrawString(rgstr, fnt, Brushes.Black, len, 40)
             End If
         End If
         If uekai = 2 Then
@@ -580,22 +580,22 @@ Public Class Form81
 
                 gg.DrawLine(rutopen, 450, 68, len + ten + 8, 68)
                 ' Centres each line over the bar. The "3" gets offset (69 - 29) / 2 = 20.
-                Hankei = (len + ten - 455 - (TextBox7.Text.Length * 29)) / 2
-                gg.DrawString(TextBox7.Text, fnt, Brushes.Black, 450 + Hankei, 10)
-                Hankei = (len + ten - 455 - (TextBox6.Text.Length * 29)) / 2
-                gg.DrawString(TextBox6.Text, fnt, Brushes.Black, 450 + Hankei, 70)
+                furi = (len + ten - 455 - (TextBox7.Text.Length * 29)) / 2
+                gg.DrawString(TextBox7.Text, fnt, Brushes.Black, 450 + furi, 10)
+                furi = (len + ten - 455 - (TextBox6.Text.Length * 29)) / 2
+                gg.DrawString(TextBox6.Text, fnt, Brushes.Black, 450 + furi, 70)
 
             Else
-                s1 = TextBox7.Text.Substring(0, ss + 1)
-                chahu = TextBox7.Text.Substring(ss + 1)
-                ten = chahu.Length * 29 + 15
-                gg.DrawString(s1, fnt, Brushes.Black, 450, 10)
+                lfstr = TextBox7.Text.Substring(0, ss + 1)
+                rgstr = TextBox7.Text.Substring(ss + 1)
+                ten = rgstr.Length * 29 + 15
+                gg.DrawString(lfstr, fnt, Brushes.Black, 450, 10)
                 gg.DrawLine(rutopen, len, 15, len + ten, 15)
-                gg.DrawString(chahu, fnt, Brushes.Black, len, 10)
+                gg.DrawString(rgstr, fnt, Brushes.Black, len, 10)
                 gg.DrawLine(rutopen, 450, 68, len + ten + 5, 68)
                 ' With "3√15" over "10", the denominator offset is (514 + 73 - 455 - 58) / 2 = 37.
-                Hankei = (len + ten - 455 - (TextBox6.Text.Length * 29)) / 2
-                gg.DrawString(TextBox6.Text, fnt, Brushes.Black, 450 + Hankei, 70)
+                furi = (len + ten - 455 - (TextBox6.Text.Length * 29)) / 2
+                gg.DrawString(TextBox6.Text, fnt, Brushes.Black, 450 + furi, 70)
 
             End If
         End If

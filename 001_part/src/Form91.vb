@@ -1326,9 +1326,9 @@ Public Class Form91
         '２行
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then
             If usn = "" Then
-                Dim idwarf As Integer
-                idwarf = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
-                gb.DrawString(musn, fnbig, Brushes.Black, idwarf, 0)
+                Dim itix2 As Integer
+                itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
+                gb.DrawString(musn, fnbig, Brushes.Black, itix2, 0)
             Else
                 gb.DrawString(musn, fnbig, Brushes.Black, 0 + 0, 0)
 
@@ -1338,9 +1338,9 @@ Public Class Form91
 
             End If
             If ssn = "" Then
-                Dim idwarf As Integer
-                idwarf = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * mssn.Length)) / 2
-                gb.DrawString(mssn, fnbig, Brushes.Black, idwarf, 55 + 0)
+                Dim itix2 As Integer
+                itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * mssn.Length)) / 2
+                gb.DrawString(mssn, fnbig, Brushes.Black, itix2, 55 + 0)
             Else
                 gb.DrawString(mssn, fnbig, Brushes.Black, sn3m, 55 + 0)
                 gb.DrawString("√", fnbig, Brushes.Black, sn3m + (mssn.Length * 27), 55)
@@ -1349,9 +1349,9 @@ Public Class Form91
             End If
         Else
             If usn = "" Then
-                Dim idwarf As Integer
-                idwarf = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
-                gb.DrawString(musn, fnbig, Brushes.Black, idwarf, 0)
+                Dim itix2 As Integer
+                itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
+                gb.DrawString(musn, fnbig, Brushes.Black, itix2, 0)
             Else
                 gb.DrawString(musn, fnbig, Brushes.Black, sn3m + 0, 0)
                 gb.DrawString("√", fnbig, Brushes.Black, sn3m + (musn.Length * 27), 0)
@@ -1359,9 +1359,9 @@ Public Class Form91
                 gb.DrawLine(rutopen, 38 + sn3m + (musn.Length * 27), 5, (27 * usn.Length) + 20 + 38 + sn3m + (musn.Length * 27), 5)
             End If
             If ssn = "" Then
-                Dim idwarf As Integer
-                idwarf = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * mssn.Length)) / 2
-                gb.DrawString(mssn, fnbig, Brushes.Black, idwarf, 55 + 0)
+                Dim itix2 As Integer
+                itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * mssn.Length)) / 2
+                gb.DrawString(mssn, fnbig, Brushes.Black, itix2, 55 + 0)
             Else
                 gb.DrawString(mssn, fnbig, Brushes.Black, 0, 55)
                 gb.DrawString("√", fnbig, Brushes.Black, (mssn.Length * 27), 55)
