@@ -1057,13 +1057,11 @@ Public Class Form71
             If usn = "1" Then '分母の1も消す
                 musn = "1" : usn = ""
             Else
-                musn = "" : usn = usn
+                musn = ""
             End If
         Else
             If usn = "1" Then
-                usn = "" : musn = musn
-            Else
-                usn = usn : musn = musn
+                usn = ""
             End If
         End If
         '分母の１を消す
@@ -1071,13 +1069,11 @@ Public Class Form71
             If ssn = "1" Then
                 mssn = "1" : ssn = ""
             Else
-                mssn = "" : ssn = ssn
+                mssn = ""
             End If
         Else
             If ssn = "1" Then
                 ssn = ""
-            Else
-                ssn = ssn
             End If
         End If
 

@@ -1117,15 +1117,10 @@ Public Class Form81
                 usn = ""
             Else
                 musn = ""
-                usn = usn
             End If
         Else
             If usn = "1" Then
                 usn = ""
-                musn = musn
-            Else
-                usn = usn
-                musn = musn
             End If
         End If
         If mssn = "1" Then
@@ -1134,13 +1129,10 @@ Public Class Form81
                 ssn = ""
             Else
                 mssn = ""
-                ssn = ssn
             End If
         Else
             If ssn = "1" Then
                 ssn = ""
-            Else
-                ssn = ssn
             End If
         End If
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then

@@ -147,15 +147,10 @@ Public Class Form83
                 usn = ""
             Else
                 musn = ""
-                usn = usn
             End If
         Else
             If usn = "1" Then
                 usn = ""
-                musn = musn
-            Else
-                usn = usn
-                musn = musn
             End If
         End If
         If mssn = "1" Then
@@ -164,13 +159,10 @@ Public Class Form83
                 ssn = ""
             Else
                 mssn = ""
-                ssn = ssn
             End If
         Else
             If ssn = "1" Then
                 ssn = ""
-            Else
-                ssn = ssn
             End If
         End If
         If usn.Length + musn.Length > ssn.Length + mssn.Length Then

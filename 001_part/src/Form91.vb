@@ -1279,15 +1279,10 @@ Public Class Form91
                 usn = ""
             Else
                 musn = ""
-                usn = usn
             End If
         Else
             If usn = "1" Then
                 usn = ""
-                musn = musn
-            Else
-                usn = usn
-                musn = musn
             End If
         End If
 
@@ -1297,13 +1292,10 @@ Public Class Form91
                 ssn = ""
             Else
                 mssn = ""
-                ssn = ssn
             End If
         Else
             If ssn = "1" Then
                 ssn = ""
-            Else
-                ssn = ssn
             End If
 
         End If

@@ -186,15 +186,10 @@ Public Class Form93
                 usn = ""
             Else
                 musn = ""
-                usn = usn
             End If
         Else
             If usn = "1" Then
                 usn = ""
-                musn = musn
-            Else
-                usn = usn
-                musn = musn
             End If
         End If
         If mssn = "1" Then
@@ -203,13 +198,10 @@ Public Class Form93
                 ssn = ""
             Else
                 mssn = ""
-                ssn = ssn
             End If
         Else
             If ssn = "1" Then
                 ssn = ""
-            Else
-                ssn = ssn
             End If
         End If
         Dim itox As Integer
