@@ -272,7 +272,7 @@ Public Class Form11
                 b1 = ba1.ToString
 
                 lft = 100
-                minx = ruto(0 + lft, 40, f1)
+                minx = ruto(lft, 40, f1)
                 ggb.DrawString("×", fnt, Brushes.Black, minx + lft, 40)
                 t = ruto(minx + 50 + lft, 40, b1)
 
@@ -296,7 +296,7 @@ Public Class Form11
                     lft = 100
                     ' Pattern 2: (√p)² = p, e.g. (√7)² → 7. rutokakko returns the width it used,
                     ' so "=" follows right after it.
-                    minx = rutokakko(lft + 0, 40, 0, fa1, 2)
+                    minx = rutokakko(lft, 40, 0, fa1, 2)
                     ggb.DrawString("=", fnbig, Brushes.Black, minx + lft, 40)
                     kota1 = fa1
                     kota1st = kota1.ToString
@@ -312,7 +312,7 @@ Public Class Form11
 
                     lft = 100
                     ' Pattern 3: (-√p)² = p, so the expected answer has no minus.
-                    minx = rutokakko(lft + 0, 40, -1, fa1, 2)
+                    minx = rutokakko(lft, 40, -1, fa1, 2)
                     ggb.DrawString("=", fnbig, Brushes.Black, minx + lft, 40)
                     kota1 = fa1
                     kota1st = kota1.ToString
@@ -331,7 +331,7 @@ Public Class Form11
 
                     lft = 100
                     ' Pattern 4: √(p²) = p.
-                    minx = rutonaka2(lft + 0, 40, 0, fa1)
+                    minx = rutonaka2(lft, 40, 0, fa1)
                     ggb.DrawString("=", fnbig, Brushes.Black, minx + lft, 40)
                     kota1 = fa1
                     kota1st = kota1.ToString
@@ -348,7 +348,7 @@ Public Class Form11
 
                         lft = 100
                         ' Pattern 5: √((-p)²) = p, e.g. √((-5)²) → 5.
-                        minx = rutonaka2(lft + 0, 40, -1, fa1)
+                        minx = rutonaka2(lft, 40, -1, fa1)
                         ggb.DrawString("=", fnbig, Brushes.Black, minx + lft, 40)
                         kota1 = fa1
                         kota1st = kota1.ToString
@@ -362,7 +362,7 @@ Public Class Form11
                         b1 = ba1.ToString
 
                         ' lft is still 0 in this branch, so this problem starts at the left edge.
-                        minx = rutokakko(lft + 0, 40, 0, fa1, 2)
+                        minx = rutokakko(lft, 40, 0, fa1, 2)
                         ggb.DrawString("×", fnt, Brushes.Black, minx + lft, 40)
 
                         t = ruto(minx + 50 + lft, 40, b1)
@@ -409,7 +409,7 @@ Public Class Form11
                 f2 = fa2.ToString
 
                 ' fa1 is an Integer passed as sn and converted to its digit string.
-                minx = ruto(0 + lft, 40, fa1)
+                minx = ruto(lft, 40, fa1)
                 ggb.DrawString("×", fnt, Brushes.Black, minx + lft, 40)
                 t = ruto(minx + 50 + lft, 40, b1)
                 ggb.DrawString("×", fnt, Brushes.Black, minx + t + lft + 50, 40)

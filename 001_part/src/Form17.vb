@@ -382,7 +382,7 @@ Public Class Form17
 
 
         If usn.Length > ssn.Length Then
-            gb.DrawString("√", fnbig, Brushes.Black, 0 + kakko, 0)
+            gb.DrawString("√", fnbig, Brushes.Black, kakko, 0)
             gb.DrawString(usn, fnbig, Brushes.Black, 38 + kakko, 1)
             gb.DrawLine(rutopen, 38 + kakko, 5, 27 * usn.Length + 20 + 38 + kakko, 5)
 
@@ -395,7 +395,7 @@ Public Class Form17
             gb.DrawString(usn, fnbig, Brushes.Black, 38 + kokousa + kakko, 1)
             gb.DrawLine(rutopen, 38 + kokousa + kakko, 5, 27 * usn.Length + 20 + 38 + kokousa + kakko, 5)
 
-            gb.DrawString("√", fnbig, Brushes.Black, 0 + kakko, 55)
+            gb.DrawString("√", fnbig, Brushes.Black, kakko, 55)
             gb.DrawString(ssn, fnbig, Brushes.Black, 38 + kakko, 56)
             gb.DrawLine(rutopen, 38 + kakko, 60, 27 * ssn.Length + 20 + 38 + kakko, 60)
 

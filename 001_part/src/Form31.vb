@@ -137,7 +137,7 @@ Public Class Form31
 
             ggb.FillRectangle(Brushes.White, 0, 0, 610, 130)
             yy = 50
-            ggb.DrawString(f1, fnbig, Brushes.Black, (0 + yy), 40)
+            ggb.DrawString(f1, fnbig, Brushes.Black, yy, 40)
             ' ruto copies its whole 350×80 white scratch image, which covers anything already
             ' drawn to its right. The "×" and f2 must therefore be drawn after it. Example: with
             ' f1 "3" the root starts at x 83, ruto returns 75 for "6", and bto is 75+27+50 = 152.

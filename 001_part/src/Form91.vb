@@ -1009,7 +1009,7 @@ Public Class Form91
 
             gb.DrawString("√", fnbig, Brushes.Black, 0, 0)
             gb.DrawString(usn, fnbig, Brushes.Black, 38, 1)
-            gb.DrawLine(rutopen, 0 + 38, 5, (27 * usn.Length) + 20 + 38, 5)
+            gb.DrawLine(rutopen, 38, 5, (27 * usn.Length) + 20 + 38, 5)
 
             gb.DrawString("√", fnbig, Brushes.Black, sn3, 55)
             gb.DrawString(ssn, fnbig, Brushes.Black, sn3 + 38, 56)
@@ -1322,19 +1322,19 @@ Public Class Form91
                 itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
                 gb.DrawString(musn, fnbig, Brushes.Black, itix2, 0)
             Else
-                gb.DrawString(musn, fnbig, Brushes.Black, 0 + 0, 0)
+                gb.DrawString(musn, fnbig, Brushes.Black, 0, 0)
 
-                gb.DrawString("√", fnbig, Brushes.Black, 0 + (musn.Length * 27), 0)
+                gb.DrawString("√", fnbig, Brushes.Black, musn.Length * 27, 0)
                 gb.DrawString(usn, fnbig, Brushes.Black, (musn.Length * 27) + 38, 1)
-                gb.DrawLine(rutopen, 0 + 38 + (musn.Length * 27), 5, (27 * usn.Length) + 20 + 38 + (musn.Length * 27), 5)
+                gb.DrawLine(rutopen, 38 + (musn.Length * 27), 5, (27 * usn.Length) + 20 + 38 + (musn.Length * 27), 5)
 
             End If
             If ssn = "" Then
                 Dim itix2 As Integer
                 itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * mssn.Length)) / 2
-                gb.DrawString(mssn, fnbig, Brushes.Black, itix2, 55 + 0)
+                gb.DrawString(mssn, fnbig, Brushes.Black, itix2, 55)
             Else
-                gb.DrawString(mssn, fnbig, Brushes.Black, sn3m, 55 + 0)
+                gb.DrawString(mssn, fnbig, Brushes.Black, sn3m, 55)
                 gb.DrawString("√", fnbig, Brushes.Black, sn3m + (mssn.Length * 27), 55)
                 gb.DrawString(ssn, fnbig, Brushes.Black, sn3m + 38 + (mssn.Length * 27), 56)
                 gb.DrawLine(rutopen, 38 + sn3m + (mssn.Length * 27), 60, (27 * ssn.Length) + 20 + 38 + sn3m + (mssn.Length * 27), 60)
@@ -1345,7 +1345,7 @@ Public Class Form91
                 itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * musn.Length)) / 2
                 gb.DrawString(musn, fnbig, Brushes.Black, itix2, 0)
             Else
-                gb.DrawString(musn, fnbig, Brushes.Black, sn3m + 0, 0)
+                gb.DrawString(musn, fnbig, Brushes.Black, sn3m, 0)
                 gb.DrawString("√", fnbig, Brushes.Black, sn3m + (musn.Length * 27), 0)
                 gb.DrawString(usn, fnbig, Brushes.Black, sn3m + 38 + (musn.Length * 27), 1)
                 gb.DrawLine(rutopen, 38 + sn3m + (musn.Length * 27), 5, (27 * usn.Length) + 20 + 38 + sn3m + (musn.Length * 27), 5)
@@ -1353,7 +1353,7 @@ Public Class Form91
             If ssn = "" Then
                 Dim itix2 As Integer
                 itix2 = (((27 * sn4.Length) + 20 + 38 + 5) - (27 * mssn.Length)) / 2
-                gb.DrawString(mssn, fnbig, Brushes.Black, itix2, 55 + 0)
+                gb.DrawString(mssn, fnbig, Brushes.Black, itix2, 55)
             Else
                 gb.DrawString(mssn, fnbig, Brushes.Black, 0, 55)
                 gb.DrawString("√", fnbig, Brushes.Black, (mssn.Length * 27), 55)
