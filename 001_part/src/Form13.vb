@@ -53,32 +53,32 @@ Public Class Form13
     End Sub
 
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim monkind As Integer
+        Dim monpattern As Integer
         ' The values are read from Form11 on every click, so changes made there show on the next
         ' click.
-        monkind = Form11.monpattern
-        Dim ma, mb, mc, md As Integer
-        ma = Form11.fa1
-        mb = Form11.fa2
-        mc = Form11.ba1
-        md = Form11.kota1
+        monpattern = Form11.monpattern
+        Dim fa1, fa2, ba1, kota1 As Integer
+        fa1 = Form11.fa1
+        fa2 = Form11.fa2
+        ba1 = Form11.ba1
+        kota1 = Form11.kota1
         Dim itix As Integer
-        Dim fn1 As String
-        fn1 = Form11.f1
-        Dim fn2 As String
-        fn2 = Form11.f2
-        Dim bun1 As String
-        bun1 = Form11.b1
+        Dim f1 As String
+        f1 = Form11.f1
+        Dim f2 As String
+        f2 = Form11.f2
+        Dim b1 As String
+        b1 = Form11.b1
         Dim aa1 As String
-        aa1 = (ma * mc).ToString
+        aa1 = (fa1 * ba1).ToString
         Dim ss As String
         ' There is no Case Else, so any other pattern value draws nothing new, although canvas is
         ' still assigned to PictureBox1.
-        Select Case monkind
+        Select Case monpattern
             Case 1
                 '√7・√5=√7×5=√35
                 Label1.Text = "="
-                rutosoto2(0, 0, fn1, bun1, 0)
+                rutosoto2(0, 0, f1, b1, 0)
                 gg.DrawImage(rutovas, 0, 0)
                 ruto(0, 0, aa1)
                 gg.DrawImage(rutovas, 0, 80)
@@ -88,7 +88,7 @@ Public Class Form13
                 '√a²
                 Label1.Text = ""
                 gg.FillRectangle(Brushes.White, 0, 0, 400, 310)
-                gg.DrawString(fn1, fnt, Brushes.Black, 0, 0)
+                gg.DrawString(f1, fnt, Brushes.Black, 0, 0)
 
                 ss = "aの平方根は，2乗するとaになる数で，"
                 gg.DrawString(ss, fnt3, Brushes.Black, 0, 100)
@@ -109,7 +109,7 @@ Public Class Form13
                 '√(-a)²
                 Label1.Text = ""
                 gg.FillRectangle(Brushes.White, 0, 0, 400, 300)
-                gg.DrawString(fn1, fnt, Brushes.Black, 0, 0)
+                gg.DrawString(f1, fnt, Brushes.Black, 0, 0)
                 ss = "aの平方根は，2乗するとaになる数で，"
                 gg.DrawString(ss, fnt3, Brushes.Black, 0, 100)
                 ss = "ルートは平方根を表しているから"
@@ -127,18 +127,18 @@ Public Class Form13
                 Label2.Text = "="
                 Label3.Text = "="
                 gg.FillRectangle(Brushes.White, 0, 0, 450, 350)
-                rutosoto(0, 0, fn1, fn1, 1)
+                rutosoto(0, 0, f1, f1, 1)
                 gg.DrawImage(rutovas, 0, 0)
-                itix = ruto(0, 0, fn1)
+                itix = ruto(0, 0, f1)
                 ggb.DrawString("×", fnbig, Brushes.Black, itix, 0)
-                ' The 50 px gap leaves room for the "×" drawn at itix. For fn1="3", ruto returns
+                ' The 50 px gap leaves room for the "×" drawn at itix. For f1="3", ruto returns
                 ' 38+27+10=75, so the second root starts at 125.
-                itix = ruto(itix + 50, 0, fn1)
+                itix = ruto(itix + 50, 0, f1)
                 gg.DrawImage(rutovas, 0, 80)
-                rutokakko(0, 0, 1, fn1, 2)
+                rutokakko(0, 0, 1, f1, 2)
                 gg.DrawImage(rutovas, 0, 160)
 
-                gg.DrawString(fn1, fnt, Brushes.Black, 0, 240)
+                gg.DrawString(f1, fnt, Brushes.Black, 0, 240)
                 jyouhou()
             Case 5
                 '√(-a)・√(-a)=a
@@ -147,41 +147,41 @@ Public Class Form13
                 Label3.Text = "="
                 Label4.Text = "="
                 gg.FillRectangle(Brushes.White, 0, 0, 450, 400)
-                ss = "(-" + fn1 + ")"
+                ss = "(-" + f1 + ")"
                 rutosoto(0, 0, ss, ss, 1)
                 gg.DrawImage(rutovas, 0, 0)
-                rutosoto(0, 0, fn1, fn1, 1)
+                rutosoto(0, 0, f1, f1, 1)
                 gg.DrawImage(rutovas, 0, 80)
-                itix = ruto(0, 0, fn1)
+                itix = ruto(0, 0, f1)
                 ggb.DrawString("×", fnbig, Brushes.Black, itix, 0)
-                itix = ruto(itix + 50, 0, fn1)
+                itix = ruto(itix + 50, 0, f1)
                 gg.DrawImage(rutovas, 0, 160)
-                rutokakko(0, 0, 1, fn1, 2)
+                rutokakko(0, 0, 1, f1, 2)
                 gg.DrawImage(rutovas, 0, 240)
 
-                gg.DrawString(fn1, fnt, Brushes.Black, 0, 320)
+                gg.DrawString(f1, fnt, Brushes.Black, 0, 320)
                 jyouhou()
             Case 6
                 Label1.Text = "="
                 gg.FillRectangle(Brushes.White, 0, 0, 450, 160)
                 ggb.FillRectangle(Brushes.White, 0, 0, 200, 60)
-                ss = fn1 + "×"
+                ss = f1 + "×"
                 ggb.DrawString(ss, fnt, Brushes.Black, 0, 0)
-                ' For fn1="2", ss="2×" and the root starts at 2*28+20=76.
-                itix = ruto(ss.Length * 28 + 20, 0, bun1)
+                ' For f1="2", ss="2×" and the root starts at 2*28+20=76.
+                itix = ruto(ss.Length * 28 + 20, 0, b1)
                 gg.DrawImage(rutovas, 0, 0)
 
-                ggb.DrawString(fn1, fnt, Brushes.Black, 0, 0)
-                itix = 28 * fn1.Length + 5
-                ' For fn1="2", the stamp starts at 33, to the left of where the earlier stamp
+                ggb.DrawString(f1, fnt, Brushes.Black, 0, 0)
+                itix = 28 * f1.Length + 5
+                ' For f1="2", the stamp starts at 33, to the left of where the earlier stamp
                 ' began. Its opaque block therefore covers what was drawn there before.
-                itix = ruto(itix, 0, bun1)
+                itix = ruto(itix, 0, b1)
                 gg.DrawImage(rutovas, 0, 80)
             Case 7
                 Label1.Text = "="
-                ruto3(0, 0, fn1, bun1, fn2)
+                ruto3(0, 0, f1, b1, f2)
                 gg.DrawImage(rutovas, 0, 0)
-                ruto(0, 0, (ma * mc * mb).ToString)
+                ruto(0, 0, (fa1 * ba1 * fa2).ToString)
                 gg.DrawImage(rutovas, 0, 80)
                 jyouhou()
         End Select

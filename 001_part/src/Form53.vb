@@ -57,13 +57,13 @@ Public Class Form53
     '根号の最後の数字1を省略していることを前提とする
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
 
-        Dim a1 As Integer = Form51.fa1
-        Dim a2 As Integer = Form51.fa2
-        Dim b1 As Integer = Form51.ba1
+        Dim fa1 As Integer = Form51.fa1
+        Dim fa2 As Integer = Form51.fa2
+        Dim ba1 As Integer = Form51.ba1
         Dim monpattern As Integer = Form51.monpattern
-        Dim figurename As String = Form51.f1
-        Dim figurename2 As String = Form51.f2
-        Dim lastnum As String = Form51.b1
+        Dim f1 As String = Form51.f1
+        Dim f2 As String = Form51.f2
+        Dim b1 As String = Form51.b1
         Dim itix As Integer
 
         ' The strip is blanked once before the Select. Case 4 draws its first step without
@@ -72,7 +72,7 @@ Public Class Form53
         Select Case monpattern
             Case 1
                 ' Rows read √(f×f), √f×√f, (√f)², f.
-                rutosoto(0, 0, figurename, figurename, 0)
+                rutosoto(0, 0, f1, f1, 0)
                 ' rutovas is 550×400, but only its top rows are ever painted and the rest stays
                 ' transparent. Drawing the whole bitmap shrunk to 320×250 therefore leaves the
                 ' earlier steps on canvas visible. Each step sits 55 px below the one before and
@@ -80,87 +80,87 @@ Public Class Form53
                 gg.DrawImage(rutovas, 0, 15, 320, 250)
                 Label1.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                itix = ruto(0, 0, figurename)
+                itix = ruto(0, 0, f1)
                 ggb.DrawString("×", fnbig, Brushes.Black, itix, 0)
-                ruto(itix + 50, 0, figurename)
+                ruto(itix + 50, 0, f1)
                 gg.DrawImage(rutovas, 0, 70, 320, 250)
                 Label2.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                rutokakko(0, 0, 1, figurename, 2)
+                rutokakko(0, 0, 1, f1, 2)
                 gg.DrawImage(rutovas, 0, 125, 320, 250)
                 Label3.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                ggb.DrawString(figurename, fnbig, Brushes.Black, 0, 0)
+                ggb.DrawString(f1, fnbig, Brushes.Black, 0, 0)
                 gg.DrawImage(rutovas, 0, 180, 320, 250)
             Case 2
-                ' Rows read √(f×f), √((-1)×a1×(-1)×a1), √(a1×a1), (√a1)², a1.
-                rutosoto2(0, 0, "(" + figurename + ")", "(" + figurename + ")", 0)
+                ' Rows read √(f×f), √((-1)×fa1×(-1)×fa1), √(fa1×fa1), (√fa1)², fa1.
+                rutosoto2(0, 0, "(" + f1 + ")", "(" + f1 + ")", 0)
                 gg.DrawImage(rutovas, 0, 15, 320, 250)
                 Label1.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                itix = ruto4(0, 0, "(-1)", a1.ToString, "(-1)", a1.ToString)
+                itix = ruto4(0, 0, "(-1)", fa1.ToString, "(-1)", fa1.ToString)
                 gg.DrawImage(rutovas, 0, 70, 320, 250)
                 Label2.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                rutosoto2(0, 0, a1.ToString, a1.ToString, 0)
+                rutosoto2(0, 0, fa1.ToString, fa1.ToString, 0)
                 gg.DrawImage(rutovas, 0, 125, 320, 250)
                 Label3.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                rutokakko(0, 0, 1, a1.ToString, 2)
+                rutokakko(0, 0, 1, fa1.ToString, 2)
                 gg.DrawImage(rutovas, 0, 180, 320, 250)
                 Label4.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                ggb.DrawString(a1.ToString, fnbig, Brushes.Black, 0, 0)
+                ggb.DrawString(fa1.ToString, fnbig, Brushes.Black, 0, 0)
                 gg.DrawImage(rutovas, 0, 235, 320, 250)
             Case 3
-                ' Rows read √(f×f×lastnum), √(f²)×√lastnum, f√lastnum.
-                ruto3(0, 0, figurename, figurename, lastnum)
+                ' Rows read √(f×f×b1), √(f²)×√b1, f√b1.
+                ruto3(0, 0, f1, f1, b1)
                 gg.DrawImage(rutovas, 0, 15, 320, 250)
                 Label1.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                itix = rutonaka2(0, 0, 1, figurename)
+                itix = rutonaka2(0, 0, 1, f1)
                 ggb.DrawString("×", fnbig, Brushes.Black, itix, 0)
-                ruto(itix + 50, 0, lastnum)
+                ruto(itix + 50, 0, b1)
                 gg.DrawImage(rutovas, 0, 70, 320, 250)
                 Label2.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                itix = figurename.Length * 27 + 10
-                ggb.DrawString(figurename, fnbig, Brushes.Black, 0, 0)
-                ruto(itix, 0, lastnum)
+                itix = f1.Length * 27 + 10
+                ggb.DrawString(f1, fnbig, Brushes.Black, 0, 0)
+                ruto(itix, 0, b1)
                 gg.DrawImage(rutovas, 0, 125, 320, 250)
             Case 4
-                figurename = a1.ToString
+                f1 = fa1.ToString
                 ' itix is fixed here from the coefficient's width and reused in the next steps, so
                 ' the first "×" stays in the same column. Only the last step reassigns it.
-                itix = figurename2.Length * 27
-                ggb.DrawString(figurename2, fnbig, Brushes.Black, 0, 0)
+                itix = f2.Length * 27
+                ggb.DrawString(f2, fnbig, Brushes.Black, 0, 0)
                 ggb.DrawString("×", fnbig, Brushes.Black, itix, 0)
-                ruto3(itix + 50, 0, figurename, figurename, lastnum) '根号内は普通の形
+                ruto3(itix + 50, 0, f1, f1, b1) '根号内は普通の形
                 gg.DrawImage(rutovas, 0, 15, 320, 250)
                 Label1.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                ggb.DrawString(figurename2, fnbig, Brushes.Black, 0, 0)                'パターン2　a*b*√c
+                ggb.DrawString(f2, fnbig, Brushes.Black, 0, 0)                'パターン2　a*b*√c
                 ggb.DrawString("×", fnbig, Brushes.Black, itix, 0)
-                Dim itiy2 = rutonaka2(itix + 50, 0, 1, figurename) '根号内は普通の
+                Dim itiy2 = rutonaka2(itix + 50, 0, 1, f1) '根号内は普通の
                 ggb.DrawString("×", fnbig, Brushes.Black, itix + itiy2 + 50, 0)
-                ruto(itix + itiy2 + 100, 0, lastnum)
+                ruto(itix + itiy2 + 100, 0, b1)
                 gg.DrawImage(rutovas, 0, 70, 320, 250)
                 Label2.Text = "="                                                  'パターン3　a√b * c√b
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                ggb.DrawString(figurename2, fnbig, Brushes.Black, 0, 0)
+                ggb.DrawString(f2, fnbig, Brushes.Black, 0, 0)
                 ggb.DrawString("×", fnbig, Brushes.Black, itix, 0)
-                ggb.DrawString(figurename, fnbig, Brushes.Black, itix + 55, 0)
-                itiy2 = figurename.Length * 27 + 10 + 40
+                ggb.DrawString(f1, fnbig, Brushes.Black, itix + 55, 0)
+                itiy2 = f1.Length * 27 + 10 + 40
                 ggb.DrawString("×", fnbig, Brushes.Black, itix + itiy2, 0)
-                ruto(itix + itiy2 + 55, 0, lastnum)
+                ruto(itix + itiy2 + 55, 0, b1)
                 gg.DrawImage(rutovas, 0, 125, 320, 250)
                 Label3.Text = "="
                 ggb.FillRectangle(Brushes.White, 0, 0, 1000, 80)
-                ' The final coefficient is the product a1*a2, so its width comes from that
-                ' product's digits, not from figurename2.
-                itix = (a1 * a2).ToString.Length * 27 + 10
-                ggb.DrawString((a1 * a2).ToString, fnbig, Brushes.Black, 0, 0)      'パターン4　a√b *c√b * d√b
-                ruto(itix, 0, lastnum)
+                ' The final coefficient is the product fa1*fa2, so its width comes from that
+                ' product's digits, not from f2.
+                itix = (fa1 * fa2).ToString.Length * 27 + 10
+                ggb.DrawString((fa1 * fa2).ToString, fnbig, Brushes.Black, 0, 0)      'パターン4　a√b *c√b * d√b
+                ruto(itix, 0, b1)
                 gg.DrawImage(rutovas, 0, 180, 320, 250)
         End Select
         PictureBox1.Image = canvas

@@ -43,22 +43,19 @@ Public Class Form63
         jyouhou()
     End Sub
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
-        Dim n1 As Integer = Form61.fa1
-        Dim n2 As Integer = Form61.ba1
-        Dim s1 As String = Form61.f1
-        Dim s2 As String = Form61.b1
-        Dim s3 As Integer = Form61.kota1
-        Dim s4 As String = Form61.kota1st
+        Dim f1 As String = Form61.f1
+        Dim b1 As String = Form61.b1
+        Dim kota1 As Integer = Form61.kota1
         ' rutovas is shared by every routine, so the band is whitened before each piece. Without
         ' this, the fraction and the result would overprint each other.
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
-        rutobun(0, 0, s1, s2)
+        rutobun(0, 0, f1, b1)
         ' Scales the 550x400 buffer down to 350x250. The result below goes 70 px lower at a
         ' different width, so both sit inside PictureBox1.
         gg.DrawImage(rutovas, 0, 0, 350, 250)
         Label1.Text = "="
         ggb.FillRectangle(Brushes.White, 0, 0, 1000, 160)
-        ruto(0, 0, s3.ToString)
+        ruto(0, 0, kota1.ToString)
         gg.DrawImage(rutovas, 0, 70, 320, 250)
         PictureBox1.Image = canvas
     End Sub
