@@ -220,8 +220,7 @@ Public Class Form64
         'itixは，スタート位置で，itiyは，縦の位置
         '27の部分は変更できる。
         Dim moji As String
-        Dim gainenlen As Integer
-        Dim kotaix As Integer
+        Dim bun As Integer
         Dim sisuix As Integer
         If nsn = "" Or ssn = "" Then
             Return 0
@@ -242,9 +241,8 @@ Public Class Form64
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        gainenlen = 38 + 27 * moji.Length + 10 + 18 + 10 + sisuix
-        kotaix = gainenlen
-        Return kotaix
+        bun = 38 + 27 * moji.Length + 10 + 18 + 10 + sisuix
+        Return bun
     End Function
 
     ''' <summary>
@@ -284,9 +282,8 @@ Public Class Form64
         ' The whole white strip is copied, so anything already on rutovas to the right of itix is
         ' painted over. Formulas must therefore be drawn from left to right.
         ggb.DrawImage(mgaa, itix, itiy)
-        Dim gainenlen As Integer = 38 + 27 * sn.Length + 10
-        Dim kotaix As Integer = gainenlen
-        Return kotaix
+        Dim bun As Integer = 38 + 27 * sn.Length + 10
+        Return bun
     End Function
 
     ''' <summary>
@@ -304,27 +301,27 @@ Public Class Form64
         g.DrawString("×√", fnbig, Brushes.Black, leftnen, 0)
         g.DrawString(sn2, fnbig, Brushes.Black, leftnen + 90, 0)
         leftnen = leftnen + 72
-        Dim gainenlen As Integer = 27 * sn2.Length + leftnen
-        g.DrawLine(rutopen, leftnen + 16, 5, gainenlen + 38, 5)
-        g.DrawString(")", fnbig, Brushes.Black, gainenlen + 35, 0)
+        Dim bun As Integer = 27 * sn2.Length + leftnen
+        g.DrawLine(rutopen, leftnen + 16, 5, bun + 38, 5)
+        g.DrawString(")", fnbig, Brushes.Black, bun + 35, 0)
         If sisu < 2 Then
-            gainenlen = gainenlen + 65
+            bun = bun + 65
         Else
-            g.DrawString("2", fnsisu, Brushes.Black, gainenlen + 60, 0)
-            gainenlen = gainenlen + 85
+            g.DrawString("2", fnsisu, Brushes.Black, bun + 60, 0)
+            bun = bun + 85
         End If
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        Return gainenlen
+        Return bun
     End Function
     ''' <summary>
     ''' Draws (√sn) or (-√sn) with sisu as the exponent, and returns the width used.
     ''' </summary>
     Public Function rutokakko(itix As Integer, itiy As Integer, fugoa As Integer, sn As String, sisu As Integer) As Integer
         'ルートの中に1つあって，ルート内(-√)があります。かっこ内は，sn文字の長さ,かっこの次にsisuの数があります。fugoaは，符号です。
-        Dim gainenlen As Integer
-        Dim leftnen As Integer
+        Dim bun As Integer
+        Dim left As Integer
         If sn = "" Then
             Return 0
         End If
@@ -334,26 +331,26 @@ Public Class Form64
         ' everything 30 px right.
         If fugoa = -1 Then
             g.DrawString("(-√", fnbig, Brushes.Black, 0, 0)
-            leftnen = 30
+            left = 30
         Else
             g.DrawString("(√", fnbig, Brushes.Black, 0, 0)
-            leftnen = 0
+            left = 0
         End If
 
-        g.DrawString(sn, fnbig, Brushes.Black, 53 + leftnen, 0)
-        g.DrawLine(rutopen, 58 + leftnen, 5, 27 * sn.Length + 73 + leftnen, 5)
-        g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + leftnen, 0)
+        g.DrawString(sn, fnbig, Brushes.Black, 53 + left, 0)
+        g.DrawLine(rutopen, 58 + left, 5, 27 * sn.Length + 73 + left, 5)
+        g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + left, 0)
         If sisu > 1 Then
             ' Unlike the other helpers, this one writes the sisu value itself, not a literal 2.
-            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + leftnen, 0)
-            gainenlen = 38 + 27 * sn.Length + 65 + leftnen
+            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + left, 0)
+            bun = 38 + 27 * sn.Length + 65 + left
         Else
-            gainenlen = 38 + 27 * sn.Length + 45 + leftnen
+            bun = 38 + 27 * sn.Length + 45 + left
         End If
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        Return gainenlen
+        Return bun
 
     End Function
 
@@ -366,8 +363,7 @@ Public Class Form64
         'itixは，スタート位置で，itiyは，縦の位置
         '27の部分は変更できる。
         Dim moji As String
-        Dim gainenlen As Integer
-        Dim kotaix As Integer
+        Dim bun As Integer
         Dim sisuix As Integer
         If ssn = "" Then
             Return 0
@@ -397,9 +393,8 @@ Public Class Form64
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        gainenlen = 38 + 27 * moji.Length + 34 + sisuix + 27 * ssn.Length
-        kotaix = gainenlen
-        Return kotaix
+        bun = 38 + 27 * moji.Length + 34 + sisuix + 27 * ssn.Length
+        Return bun
     End Function
 
     ''' <summary>
@@ -408,7 +403,7 @@ Public Class Form64
     Public Function rutonaka2(itix As Integer, itiy As Integer, fugo As Integer, sn As String) As Integer
         'ルートの中に文字が存在(-)有り
         Dim moji As String
-        Dim gainenlen As Integer
+        Dim bun As Integer
         Dim kotaix As Integer
         Dim fugoix
 
@@ -433,9 +428,9 @@ Public Class Form64
 
             ggb.DrawImage(mgaa, itix, itiy)
 
-            gainenlen = 38 + 27 * moji.Length + 11 + fugoix
+            bun = 38 + 27 * moji.Length + 11 + fugoix
 
-            kotaix = gainenlen
+            kotaix = bun
         End If
         Return kotaix
 
@@ -450,8 +445,7 @@ Public Class Form64
         'itixは，スタート位置で，itiyは，縦の位置
         '27の部分は変更できる。
         Dim moji As String
-        Dim gainenlen As Integer
-        Dim kotaix As Integer
+        Dim bun As Integer
         Dim sisuix As Integer
         If ssn = "" Then
             Return 0
@@ -481,9 +475,8 @@ Public Class Form64
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        gainenlen = 38 + 27 * moji.Length + 34 + sisuix + 27 * ssn.Length + 10
-        kotaix = gainenlen
-        Return kotaix
+        bun = 38 + 27 * moji.Length + 34 + sisuix + 27 * ssn.Length + 10
+        Return bun
     End Function
 
     Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click

@@ -6,13 +6,13 @@ Public Class Form84
         If dr = DialogResult.Yes Then
             Form82.Show()
             ' A white canvas the picture box's size replaces the old drawing.
-            Dim map As New Bitmap(Form82.PictureBox1.Width, Form82.PictureBox1.Height)
-            Dim img As Graphics
-            img = Graphics.FromImage(map)
-            img.FillRectangle(Brushes.White, 0, 0, Form82.PictureBox1.Width, Form82.PictureBox1.Height)
-            Form82.PictureBox1.Image = map
+            Dim bmp As New Bitmap(Form82.PictureBox1.Width, Form82.PictureBox1.Height)
+            Dim g As Graphics
+            g = Graphics.FromImage(bmp)
+            g.FillRectangle(Brushes.White, 0, 0, Form82.PictureBox1.Width, Form82.PictureBox1.Height)
+            Form82.PictureBox1.Image = bmp
             ' Only the Graphics is released; the bitmap stays in use as the picture box image.
-            img.Dispose()
+            g.Dispose()
             Form81.monsu = 1
         ElseIf dr = DialogResult.No Then
             Form81.Close()
