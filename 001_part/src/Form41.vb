@@ -806,28 +806,28 @@ Public Class Form41
 
 
         g.FillRectangle(Brushes.White, 0, 0, 350, 80)
-        Dim sisu2, tango As Integer
+        Dim left, bun As Integer
         If fugoa = -1 Then
             g.DrawString("(-√", fnbig, Brushes.Black, 0, 0)
-            sisu2 = 30
+            left = 30
 
         Else
             g.DrawString("(√", fnbig, Brushes.Black, 0, 0)
-            sisu2 = 0
+            left = 0
         End If
-        g.DrawString(sn, fnbig, Brushes.Black, 53 + sisu2, 0)
-        g.DrawLine(rutopen, 58 + sisu2, 5, 27 * sn.Length + 73 + sisu2, 5)
-        g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + sisu2, 0)
+        g.DrawString(sn, fnbig, Brushes.Black, 53 + left, 0)
+        g.DrawLine(rutopen, 58 + left, 5, 27 * sn.Length + 73 + left, 5)
+        g.DrawString(")", fnbig, Brushes.Black, 38 + 27 * sn.Length + 32 + left, 0)
         If sisu > 1 Then
-            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + sisu2, 0)
-            tango = 38 + 27 * sn.Length + 65 + sisu2
+            g.DrawString(sisu, fnsisu, Brushes.Black, 38 + 27 * sn.Length + 55 + left, 0)
+            bun = 38 + 27 * sn.Length + 65 + left
         Else
-            tango = 38 + 27 * sn.Length + 45 + sisu2
+            bun = 38 + 27 * sn.Length + 45 + left
         End If
 
         ggb.DrawImage(mgaa, itix, itiy)
 
-        rutokakko = tango
+        rutokakko = bun
 
 
     End Function

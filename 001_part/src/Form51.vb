@@ -521,7 +521,7 @@ Public Class Form51
     ''' - ( ), 15 per half-width space and 40 per full-width space, plus 7. Example: "2×3" gives 98.
     ''' </summary>
     Public Function dotsu(ByVal sss As String) As Integer
-        Dim t1 As Integer, t2 As Integer, t3 As Integer, enzan As Integer, kigou As Integer, hankaku As Integer, tinadotsu As Integer
+        Dim t1 As Integer, t2 As Integer, t3 As Integer, enzan As Integer, kigou As Integer, hankaku As Integer
         t1 = countchar(sss, "×")
         t2 = countchar(sss, "÷")
         t3 = countchar(sss, "＋")
@@ -535,8 +535,7 @@ Public Class Form51
         t2 = countchar(sss, "　")
         Dim zenkaku As Integer = t2
         t3 = sss.Length - enzan - kigou - hankaku - zenkaku
-        tinadotsu = t3 * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
-        Return tinadotsu
+        Return t3 * 30 + enzan * 31 + kigou * 18 + hankaku * 15 + zenkaku * 40 + 7
     End Function
 
     '####正答計算終

@@ -297,12 +297,12 @@ Public Class Form64
         g.DrawString("(√", fnbig, Brushes.Black, 0, 0)
         g.DrawString(sn1, fnbig, Brushes.Black, 53, 0)
         g.DrawLine(rutopen, 58, 5, 27 * sn1.Length + 73, 5)
-        Dim leftnen As Integer = 27 * sn1.Length + 60
-        g.DrawString("×√", fnbig, Brushes.Black, leftnen, 0)
-        g.DrawString(sn2, fnbig, Brushes.Black, leftnen + 90, 0)
-        leftnen = leftnen + 72
-        Dim bun As Integer = 27 * sn2.Length + leftnen
-        g.DrawLine(rutopen, leftnen + 16, 5, bun + 38, 5)
+        Dim nagasa As Integer = 27 * sn1.Length + 60
+        g.DrawString("×√", fnbig, Brushes.Black, nagasa, 0)
+        g.DrawString(sn2, fnbig, Brushes.Black, nagasa + 90, 0)
+        nagasa = nagasa + 72
+        Dim bun As Integer = 27 * sn2.Length + nagasa
+        g.DrawLine(rutopen, nagasa + 16, 5, bun + 38, 5)
         g.DrawString(")", fnbig, Brushes.Black, bun + 35, 0)
         If sisu < 2 Then
             bun = bun + 65
