@@ -11,7 +11,7 @@ Public Class Form94
     End Sub
     Private Sub Form94_SizeChanged(sender As Object, e As EventArgs) Handles Me.SizeChanged
         PictureBox1.Width = Me.Width
-        PictureBox1.Height = Me.Height()
+        PictureBox1.Height = Me.Height
     End Sub
 
     Sub jikou()
